@@ -1,0 +1,26 @@
+Imports System.Globalization
+Imports System.Threading
+Imports Microsoft.Practices.CompositeUI
+
+''' <summary>Starts the shell: the root WorkItem, its services, the main window and the module.</summary>
+Public Module Program
+
+    Sub Main()
+        Application.EnableVisualStyles()
+        Application.Run(Start())
+    End Sub
+
+    ''' <summary>Sets up the shell as Main does and shows its main window; tests start the program here.</summary>
+    Public Function Start() As ShellForm
+        ' The module compares dates with their en-US text.
+        Thread.CurrentThread.CurrentCulture = CultureInfo.GetCultureInfo("en-US")
+        Dim root As New WorkItem()
+        ' Services: the translator service and the stand-in services are registered here in root.Services.
+        Dim shell = root.Items.AddNew(Of ShellForm)()
+        root.Workspaces.Add(shell.MainWorkspace, "MainWorkspace")
+        ' Modules: the scheduler module is loaded here through its ModuleInitializer.
+        shell.Show()
+        Return shell
+    End Function
+
+End Module

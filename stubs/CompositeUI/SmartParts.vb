@@ -1,0 +1,33 @@
+' Stand-in for the Composite UI Application Block's smart parts and workspaces.
+Namespace Microsoft.Practices.CompositeUI.SmartParts
+
+    ''' <summary>Marks a view that is tracked in the SmartParts of the WorkItem it is built in.</summary>
+    <AttributeUsage(AttributeTargets.Class)>
+    Public NotInheritable Class SmartPartAttribute
+        Inherits Attribute
+    End Class
+
+    Public Interface IWorkspace
+        Sub Show(smartPart As Object)
+        Sub Close(smartPart As Object)
+    End Interface
+
+    ''' <summary>Shows one view at a time, filling the workspace; a non-top-level Form is shown as a child control.</summary>
+    Public Class DeckWorkspace
+        Inherits Panel
+        Implements IWorkspace
+
+        Public Overloads Sub Show(smartPart As Object) Implements IWorkspace.Show
+            Dim view = CType(smartPart, Control)
+            view.Dock = DockStyle.Fill
+            Controls.Add(view)
+            view.BringToFront()
+            view.Show()
+        End Sub
+
+        Public Sub Close(smartPart As Object) Implements IWorkspace.Close
+            Controls.Remove(CType(smartPart, Control))
+        End Sub
+    End Class
+
+End Namespace
