@@ -63,7 +63,7 @@ Namespace [Interface]
 
         ''' <summary>Closes the view in the workspace that shows it and removes it from the WorkItem.</summary>
         Protected Sub CloseView()
-            CType(CType(CObj(View), Control).Parent, IWorkspace).Close(View)
+            CType(CType(CObj(View), System.Windows.Forms.Control).Parent, IWorkspace).Close(View)
             WorkItem.SmartParts.Remove(View)
         End Sub
 
