@@ -9,7 +9,8 @@ Namespace DevExpress.XtraEditors
     ''' <summary>
     ''' A text editor with a drop-down button (or F4, Alt+Down) that opens a popup window below it.
     ''' ShowPopup raises Popup once the window is shown; ClosePopup raises the cancellable
-    ''' QueryCloseUp and then Closed. Escape, and unless turned off a click outside, close it.
+    ''' QueryCloseUp and then Closed. Escape, and unless turned off a mouse click outside the
+    ''' popup and the editor, close it.
     ''' </summary>
     Public MustInherit Class PopupBaseEdit
         Inherits TextEdit
@@ -17,7 +18,7 @@ Namespace DevExpress.XtraEditors
 
         Private ReadOnly _button As New Button With {.Dock = DockStyle.Right, .Width = 18, .TabStop = False}
         Private _popup As Form
-        Private _closedAt As Date
+        Private _outerClick As OuterClickFilter
 
         Public Event Popup As EventHandler
         Public Event QueryCloseUp As CancelEventHandler
@@ -55,14 +56,17 @@ Namespace DevExpress.XtraEditors
         Public Sub ShowPopup()
             If Properties.ReadOnly OrElse (_popup IsNot Nothing AndAlso _popup.Visible) Then Return
             Dim old As Form = _popup
-            _popup = New Form With {.FormBorderStyle = FormBorderStyle.None, .ShowInTaskbar = False,
+            _popup = New Form With {.FormBorderStyle = FormBorderStyle.None, .ShowInTaskbar = False, .TopMost = True,
                 .StartPosition = FormStartPosition.Manual, .KeyPreview = True, .BindingContext = BindingContext,
-                .Owner = TryCast(TopLevelControl, Form), .Location = PointToScreen(New Point(0, Height))}
+                .Location = PointToScreen(New Point(0, Height))}
             FillPopup(_popup)
             old?.Dispose()
-            AddHandler _popup.Deactivate, Sub(s, e) If Properties.CloseOnOuterMouseClick Then ClosePopup()
             AddHandler _popup.KeyDown, Sub(s, e) If e.KeyCode = Keys.Escape Then ClosePopup()
             _popup.Show()
+            If Properties.CloseOnOuterMouseClick Then
+                _outerClick = New OuterClickFilter(Me)
+                Application.AddMessageFilter(_outerClick)
+            End If
             RaiseEvent Popup(Me, EventArgs.Empty)
         End Sub
 
@@ -71,7 +75,7 @@ Namespace DevExpress.XtraEditors
             Dim e As New CancelEventArgs
             RaiseEvent QueryCloseUp(Me, e)
             If e.Cancel Then Return
-            _closedAt = Date.Now
+            Application.RemoveMessageFilter(_outerClick)
             _popup.Hide()
             Box.Focus()
             RaiseEvent Closed(Me, New ClosedEventArgs)
@@ -82,15 +86,38 @@ Namespace DevExpress.XtraEditors
         End Sub
 
         Private Sub Button_Click(sender As Object, e As EventArgs)
-            ' A click outside closes the popup first; that same click on the button must not reopen it.
-            If (Date.Now - _closedAt).TotalMilliseconds < 300 Then Return
             If _popup IsNot Nothing AndAlso _popup.Visible Then ClosePopup() Else ShowPopup()
         End Sub
 
         Protected Overrides Sub Dispose(disposing As Boolean)
-            If disposing Then _popup?.Dispose()
+            If disposing Then
+                Application.RemoveMessageFilter(_outerClick)
+                _popup?.Dispose()
+            End If
             MyBase.Dispose(disposing)
         End Sub
+
+        ''' <summary>
+        ''' Closes the open popup on a mouse press outside it and outside its editor.
+        ''' </summary>
+        Private Class OuterClickFilter
+            Implements IMessageFilter
+
+            Private Const LeftButtonDown As Integer = &H201
+            Private Const RightButtonDown As Integer = &H204
+            Private ReadOnly _edit As PopupBaseEdit
+
+            Public Sub New(edit As PopupBaseEdit)
+                _edit = edit
+            End Sub
+
+            Public Function PreFilterMessage(ByRef m As Message) As Boolean Implements IMessageFilter.PreFilterMessage
+                Dim at As Point = Control.MousePosition
+                If (m.Msg = LeftButtonDown OrElse m.Msg = RightButtonDown) AndAlso Not _edit._popup.Bounds.Contains(at) AndAlso
+                    Not _edit.RectangleToScreen(_edit.ClientRectangle).Contains(at) Then _edit.ClosePopup()
+                Return False
+            End Function
+        End Class
 
     End Class
 
