@@ -5,9 +5,9 @@ Imports DevExpress.XtraEditors.Repository
 Namespace DevExpress.XtraEditors
 
     ''' <summary>
-    ''' A date typed in the text box or picked in a drop-down calendar. EditValue is a Date or
-    ''' Nothing; DateTime is Date.MinValue when it is Nothing. The calendar raises DrawItem for
-    ''' each day cell.
+    ''' A date typed in the text box or picked in a drop-down calendar, within Properties.MinValue
+    ''' and MaxValue. EditValue is a Date or Nothing; DateTime is Date.MinValue when it is Nothing.
+    ''' The calendar raises DrawItem for each day cell.
     ''' </summary>
     Public Class DateEdit
         Inherits PopupBaseEdit
@@ -43,7 +43,7 @@ Namespace DevExpress.XtraEditors
             Dim d As Date
             If text.Trim() = "" Then
                 value = Nothing
-            ElseIf Date.TryParse(text, d) Then
+            ElseIf Date.TryParse(text, d) AndAlso d.Date >= Properties.MinValue.Date AndAlso d <= Properties.MaxValue Then
                 value = d
             Else
                 Return False
