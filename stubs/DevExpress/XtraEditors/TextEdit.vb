@@ -26,7 +26,10 @@ Namespace DevExpress.XtraEditors
             Size = New Size(100, 20)
             AddHandler Box.TextChanged, AddressOf Box_TextChanged
             AddHandler Box.KeyDown, Sub(s, e) OnEditorKeyDown(e)
-            AddHandler Box.Leave, Sub(s, e) Commit()
+            AddHandler Box.LostFocus, Sub(s, e)
+                                          Commit()
+                                          OnLostFocus(e)
+                                      End Sub
         End Sub
 
         Public ReadOnly Property Properties As RepositoryItemTextEdit
@@ -129,6 +132,21 @@ Namespace DevExpress.XtraEditors
         Private Sub Box_TextChanged(sender As Object, e As EventArgs)
             OnTextChanged(e)
             If CommitsWhileTyping AndAlso Box.Focused Then Commit()
+        End Sub
+
+        Protected Overrides Sub OnForeColorChanged(e As EventArgs)
+            MyBase.OnForeColorChanged(e)
+            If Box IsNot Nothing Then Box.ForeColor = ForeColor
+        End Sub
+
+        Public Overrides Sub ResetForeColor()
+            MyBase.ResetForeColor()
+            Box.ResetForeColor()
+        End Sub
+
+        Protected Overrides Sub OnBackColorChanged(e As EventArgs)
+            MyBase.OnBackColorChanged(e)
+            If Box IsNot Nothing Then Box.BackColor = BackColor
         End Sub
 
         Protected Overrides Sub OnGotFocus(e As EventArgs)
