@@ -3,51 +3,16 @@ Imports TALMEBEX.Infrastructure.Interface.BusinessEntities
 Namespace SystemAdmin.Scheduler.Interface.BusinessEntities
 
     ''' <summary>
-    ''' A named day template: open, closed or a holiday, its times, columns and slots. Times are
-    ''' local; the ...AsSaved values keep what the service sent.
+    ''' A named day template with its resource columns and slots.
     ''' </summary>
     Public Class cTemplateSchedule
-        Inherits cAuditedEntity
+        Inherits cScheduleDay
 
-        Public Property Id As Guid
-        Public Property Cln_ID As Guid
         Public Property Name As String
-        Public Property ClosedReason As String
-        Public Property HolidayName As String
-        Public Property OpenTime As Date?
-        Public Property OpenTimeAsSaved As Date?
-        Public Property OpenTimeDate As Date?
-        Public Property CloseTime As Date?
-        Public Property CloseTimeAsSaved As Date?
-        Public Property CloseTimeDate As Date?
         Public Property cTemplateScheduleColumnList As New ClientList(Of cTemplateScheduleColumn)
         Public Property cTemplateScheduleColumnDeletedList As New ClientList(Of cTemplateScheduleColumn)
         Public Property cTemplateAppointmentList As New ClientList(Of cTemplateAppointment)
         Public Property cTemplateAppointmentDeletedList As New ClientList(Of cTemplateAppointment)
-
-        ''' <summary>
-        ''' OpenTime under another name; the minimum date when there is none.
-        ''' </summary>
-        Public Property OpenTimeDateTime As Date
-            Get
-                Return OpenTime.GetValueOrDefault()
-            End Get
-            Set(ByVal value As Date)
-                OpenTime = value
-            End Set
-        End Property
-
-        ''' <summary>
-        ''' CloseTime under another name; the minimum date when there is none.
-        ''' </summary>
-        Public Property CloseTimeDateTime As Date
-            Get
-                Return CloseTime.GetValueOrDefault()
-            End Get
-            Set(ByVal value As Date)
-                CloseTime = value
-            End Set
-        End Property
 
     End Class
 
