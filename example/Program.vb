@@ -16,6 +16,16 @@ Public Module Program
         Thread.CurrentThread.CurrentCulture = CultureInfo.GetCultureInfo("en-US")
         Dim root As New WorkItem()
         ' Services: the translator service and the stand-in services are registered here in root.Services.
+        Dim translator As New Infrastructure.Library.EntityTranslatorService()
+        translator.RegisterEntityTranslator(New WICAppointmentDetails.EntityTranslators.WICAppointmentDetailsDataSetTranslator())
+        root.Services.Add(Of Infrastructure.Interface.Services.IEntityTranslatorService)(translator)
+        root.Services.Add(Of SystemAdminSchedulerProxyService.ISystemAdminSchedulerProxyService)(New SystemAdminSchedulerProxyService.Services.SystemAdminSchedulerProxy())
+        root.Services.Add(Of CodeController.Interface.Services.ICodeService)(New CodeController.Services.CodeService())
+        root.Services.Add(Of ErrorMessageController.Interface.Services.IErrorMessageService)(New ErrorMessageController.Services.ErrorMessageService())
+        root.Services.Add(Of LoginController.Interface.Services.ILoginService)(New LoginController.Services.LoginService())
+        root.Services.Add(Of UserController.Interface.Services.IUserService)(New UserController.Services.UserService())
+        root.Services.Add(Of LAClinicCountiesController.Interface.Services.ILocalAgencyService)(New LAClinicCountiesController.Services.LocalAgencyService())
+        root.Services.Add(Of SecurityController.Interface.Services.ISecurityService)(New SecurityController.Services.SecurityService())
         Dim shell = root.Items.AddNew(Of ShellForm)()
         root.Workspaces.Add(shell.MainWorkspace, "MainWorkspace")
         ' Modules: the scheduler module is loaded here through its ModuleInitializer.

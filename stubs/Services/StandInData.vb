@@ -11,6 +11,13 @@ Namespace StandIn
 
         Public ReadOnly Root As XElement = XElement.Load(Path.Combine(Path.GetDirectoryName(New Uri(Assembly.GetExecutingAssembly().CodeBase).LocalPath), "StandInData.xml"))
 
+        ''' <summary>
+        ''' Rows are in use unless marked Active="false".
+        ''' </summary>
+        Public Function IsActive(ByVal row As XElement) As Boolean
+            Return row.@Active <> "false"
+        End Function
+
     End Module
 
 End Namespace
