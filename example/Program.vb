@@ -28,7 +28,7 @@ Public Module Program
         root.Services.Add(Of SecurityController.Interface.Services.ISecurityService)(New SecurityController.Services.SecurityService())
         Dim shell = root.Items.AddNew(Of ShellForm)()
         root.Workspaces.Add(shell.MainWorkspace, "MainWorkspace")
-        ' Modules: the scheduler module is loaded here through its ModuleInitializer.
+        root.Items.AddNew(Of SystemAdmin.Scheduler.ModuleInitializer)().Load()
         shell.Show()
         Return shell
     End Function

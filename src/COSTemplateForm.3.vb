@@ -400,6 +400,16 @@ Partial Public Class COSTemplateForm
 
     End Sub
 
+    ''' <summary>
+    ''' Binds the scheduler to the slots of the template current in _bsTemplate; with no template
+    ''' it shows none.
+    ''' </summary>
+    Private Sub BindTemplateAppointments()
+        Dim template As cTemplateSchedule = CType(_bsTemplate.Current, cTemplateSchedule)
+        _bsTemplateAppointments.DataSource = If(template Is Nothing, New ClientList(Of cTemplateAppointment), template.cTemplateAppointmentList)
+        SchedulerStorage1.Appointments.DataSource = _bsTemplateAppointments
+    End Sub
+
     Private Sub cboLAClinic_SelectedValueChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles cboLAClinic.SelectedValueChanged
 
         If _starting Then

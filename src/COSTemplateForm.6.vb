@@ -146,6 +146,16 @@ Partial Public Class COSTemplateForm
     End Sub
 
     ''' <summary>
+    ''' Each column of the day goes through the presenter, so a saved one is kept for the save to
+    ''' delete. The loop walks a copy, as the presenter removes from the list.
+    ''' </summary>
+    Private Sub DeleteMasterScheduleColumnsForADay(ByVal ms As cMasterSchedule)
+        For Each msc As cMasterScheduleColumn In ms.cMasterScheduleColumnList.ToArray()
+            _presenter.DeleteMasterScheduleColumn(ms, msc)
+        Next
+    End Sub
+
+    ''' <summary>
     ''' Menu handler: the sender must be a DXMenuItem whose Tag holds the appointment. In master
     ''' schedule mode, real appointments are refused with message 5019. In template mode, every
     ''' appointment can be deleted. Delete raises AppointmentDeleting, which records the deletion.
@@ -396,8 +406,8 @@ Partial Public Class COSTemplateForm
 
             ' Each search finds the first schedule that has a column for this resource;
             ' Select(...).Contains(True) is true when any column matches.
-            Dim mastersched = _presenter.Data.cMasterScheduleList.FirstOrDefault(Function(ms As cMasterSchedule) ms.cMasterScheduleColumnList.Select(Function(msc) msc.SR_ID = r.ID).Contains(True))
-            Dim tempsched = _presenter.TemplateData.cTemplateScheduleList.FirstOrDefault(Function(ts As cTemplateSchedule) ts.cTemplateScheduleColumnList.Select(Function(tsc) tsc.SR_ID = r.ID).Contains(True))
+            Dim mastersched = _presenter.Data.cMasterScheduleList.FirstOrDefault(Function(ms As cMasterSchedule) ms.cMasterScheduleColumnList.Select(Function(msc) msc.SR_ID = r.Resource_Id).Contains(True))
+            Dim tempsched = _presenter.TemplateData.cTemplateScheduleList.FirstOrDefault(Function(ts As cTemplateSchedule) ts.cTemplateScheduleColumnList.Select(Function(tsc) tsc.SR_ID = r.Resource_Id).Contains(True))
             'Pri1:cScheduleResource.usagecnt is  total number of cMasterScheduleColumn's + total numbers of cTemplateScheduleColumn's
             'that exist for this resource right now.  The idea is to check to make sure that a resource is NOT deleted if it found in any cMasterScheduleColumn
             'or cTemplateScheduleColumn for the selected date or that is a future date. It may have been a COSTemplate that was previously used to create a masterschedule

@@ -500,6 +500,9 @@ Partial Public Class COSTemplateForm
     End Sub
 
     Private Sub txtTheNextXDays_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtTheNextXDays.TextChanged
+        ' Under Mono, setting the mask in InitializeComponent raises TextChanged with prompt
+        ' characters, before the presenter is set.
+        If _starting Then Return
         Dim errColl As New ClientList(Of cErrorMessage)
         ' Empty input is not flagged while typing. btnCopy_Click still rejects it when the weeks
         ' option is chosen.

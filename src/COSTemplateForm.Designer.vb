@@ -95,7 +95,7 @@ Partial Class COSTemplateForm
         CType(Me.PopupContainerControlResource, System.ComponentModel.ISupportInitialize).BeginInit()
         Me.PopupContainerControlResource.SuspendLayout()
         CType(Me.ResourcesPopupCheckedListBoxControl1.Properties, System.ComponentModel.ISupportInitialize).BeginInit()
-        Me.SuspendLayout()
+        MyBase.SuspendLayout()
         '
         'lblmodifiedDate
         '
@@ -1022,7 +1022,7 @@ Partial Class COSTemplateForm
         Me.PopupContainerControlResource.ResumeLayout(False)
         Me.PopupContainerControlResource.PerformLayout()
         CType(Me.ResourcesPopupCheckedListBoxControl1.Properties, System.ComponentModel.ISupportInitialize).EndInit()
-        Me.ResumeLayout(False)
+        MyBase.ResumeLayout(False)
         Me.PerformLayout()
 
     End Sub

@@ -1,109 +1,62 @@
-Imports Microsoft.Practices.CompositeUI
-Imports Microsoft.Practices.CompositeUI.EventBroker
-Imports TALMEBEX.Infrastructure.Interface
+Imports TALMEBEX.Infrastructure.Interface.Services
+Imports TALMEBEX.Services.SystemAdministration.BusinessObjects
+Imports TALMEBEX.SystemAdmin.Scheduler.Interface.BusinessEntities
 Imports Xunit
 
 Public Class ShellTests
-    Inherits ShellTest
-
-    Private Function LoadTestModule() As TestController
-        Window.RootWorkItem.Services.Add(Of IGreetingService)(New GreetingService())
-        Return Window.RootWorkItem.WorkItems.AddNew(Of ControlledWorkItem(Of TestController))().Controller
-    End Function
+    Inherits ScreenTest
 
     <Fact>
-    Public Sub StartShowsTheWindowWithMenuStatusLineMessagesAndMainWorkspace()
+    Public Sub StartShowsTheWindowAndLoadsTheModuleWithItsTranslators()
         Ui.Run(Sub()
                    Assert.True(Window.Visible)
                    Assert.Same(Window.MainWorkspace, Window.RootWorkItem.Workspaces("MainWorkspace"))
-                   Assert.Contains(Window.MainWorkspace, Window.Controls.Cast(Of Control)())
-                   Assert.Contains(Window.Messages, Window.Controls.Cast(Of Control)())
                    Assert.Equal("Ready", Window.StatusLabel.Text)
-                   Assert.Equal({"&File", "&Scheduler"}, Window.MainMenu.Items.Cast(Of ToolStripItem)().Select(Function(i) i.Text))
+                   Dim translators = Window.RootWorkItem.Services.Get(Of IEntityTranslatorService)(True)
+                   Dim data = translators.Translate(Of cMasterScheduleDataSetEntity)(Proxy.GetSchedulerMasterScheduleByClinicID(Seed.HomeClinic))
+                   Assert.Single(data.cMasterScheduleUpdateHistoryList)
+                   Assert.IsType(Of MasterScheduleDataSetEntity)(translators.Translate(Of MasterScheduleDataSetEntity)(data))
                End Sub)
     End Sub
 
     <Fact>
-    Public Sub MenuCommandShowsTheViewWithItsPresenterAndServices()
+    Public Sub MenuCommandShowsTheScreenWithItsOwnPresenterAndTheServices()
         Ui.Run(Sub()
-                   Dim controller = LoadTestModule()
+                   Dim screen = OpenScreen()
+                   Assert.True(screen.Visible)
+                   Assert.Same(screen, screen._presenter.View)
+                   Assert.NotNull(screen._presenter.ErrService)
                    ClickMenu("&Scheduler", "&Master Schedule/Template")
-                   Dim view = controller.View
-                   Assert.Same(Window.MainWorkspace, view.Parent)
-                   Assert.True(view.Visible)
-                   Assert.Same(view, view.Presenter.View)
-                   Assert.Same(controller.WorkItem, view.Presenter.WorkItem)
-                   Assert.Same(Window.RootWorkItem.Services.Get(Of IGreetingService)(True), view.Presenter.Greeting)
-                   Assert.True(controller.WorkItem.SmartParts.Contains(view))
+                   Dim presenters = Window.MainWorkspace.Controls.OfType(Of SystemAdmin.Scheduler.COSTemplateForm)().Select(Function(f) f._presenter).ToArray()
+                   Assert.Equal(2, presenters.Length)
+                   Assert.NotSame(presenters(0), presenters(1))
                End Sub)
     End Sub
 
     <Fact>
-    Public Sub MissingServiceThrowsWhenAskedAndFailsTheViewsBuild()
+    Public Sub StatusAndMessagesFromTheScreenReachTheShell()
         Ui.Run(Sub()
-                   Dim controller = Window.RootWorkItem.WorkItems.AddNew(Of ControlledWorkItem(Of TestController))().Controller
-                   Assert.Null(controller.WorkItem.Services.Get(Of IGreetingService)(False))
-                   Assert.Throws(Of ServiceMissingException)(Sub() controller.WorkItem.Services.Get(Of IGreetingService)(True))
-                   Assert.Throws(Of ServiceMissingException)(Sub() ClickMenu("&Scheduler", "&Master Schedule/Template"))
-                   Assert.Empty(Window.MainWorkspace.Controls)
-               End Sub)
-    End Sub
-
-    <Fact>
-    Public Sub StatusAndMessagesFromTheModuleReachTheShell()
-        Ui.Run(Sub()
-                   Dim controller = LoadTestModule()
-                   ClickMenu("&Scheduler", "&Master Schedule/Template")
-                   controller.WorkItem.EventTopics("StatusUpdate").Fire(Me, New EventArgs(Of String)("Saving Data..."), Nothing, PublicationScope.Global)
+                   Dim screen = OpenScreen()
+                   screen._presenter.DisplayStatus("Saving Data...")
                    Assert.Equal("Saving Data...", Window.StatusLabel.Text)
-                   controller.View.Presenter.DisplayErrors(New List(Of TestMessage) From {New TestMessage With {.PublicErrorDc = "First"}, New TestMessage With {.PublicErrorDc = "Second"}})
-                   Assert.Equal({"First", "Second"}, Window.Messages.Items.Cast(Of String)())
-                   controller.View.Presenter.DisplayErrors(Nothing)
+                   Dim messages As New Infrastructure.Interface.BusinessEntities.ClientList(Of ErrorMessageController.Interface.BusinessEntities.cErrorMessage)
+                   messages.Add(screen._presenter.ErrService.GetErrorMessage(5006))
+                   screen._presenter.DisplayErrors(messages)
+                   Assert.Equal({messages(0).PublicErrorDc}, Window.Messages.Items.Cast(Of String)())
+                   screen._presenter.DisplayErrors(Nothing)
                    Assert.Empty(Window.Messages.Items)
-               End Sub)
-    End Sub
-
-    <Fact>
-    Public Sub ClosingStaysOpenWhileAViewAnswersFalseAndNotAfterItsPresenterIsDisposed()
-        Ui.Run(Sub()
-                   Dim controller = LoadTestModule()
-                   ClickMenu("&Scheduler", "&Master Schedule/Template")
-                   Dim presenter = controller.View.Presenter
-                   presenter.MayClose = False
-                   Window.Close()
-                   Assert.True(Window.Visible)
-                   presenter.Dispose()
-                   Window.Close()
-                   Assert.False(Window.Visible)
-               End Sub)
-    End Sub
-
-    <Fact>
-    Public Sub SaveMenuRunsTheSaveTaskWhileItIsRegistered()
-        Ui.Run(Sub()
-                   Dim controller = LoadTestModule()
-                   ClickMenu("&Scheduler", "&Master Schedule/Template")
-                   Dim presenter = controller.View.Presenter
-                   presenter.Open()
-                   ClickMenu("&File", "&Save")
-                   Assert.Equal(1, presenter.Saves)
-                   presenter.Close()
-                   ClickMenu("&File", "&Save")
-                   Assert.Equal(1, presenter.Saves)
-                   Assert.Empty(Window.MainWorkspace.Controls)
-                   Assert.False(controller.WorkItem.SmartParts.Contains(controller.View))
                End Sub)
     End Sub
 
     <Fact>
     Public Sub MouseStaysLockedUntilEveryLockIsUndone()
         Ui.Run(Sub()
-                   Dim presenter = LoadTestModule().WorkItem.Items.AddNew(Of TestPresenter)()
-                   presenter.Lock(True)
-                   presenter.Lock(True)
-                   presenter.Lock(False)
+                   Dim presenter = OpenScreen()._presenter
+                   presenter.LockTheMouse()
+                   presenter.LockTheMouse()
+                   presenter.UnLockTheMouse()
                    Assert.True(Application.UseWaitCursor)
-                   presenter.Lock(False)
+                   presenter.UnLockTheMouse()
                    Assert.False(Application.UseWaitCursor)
                End Sub)
     End Sub

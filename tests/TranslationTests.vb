@@ -1,9 +1,10 @@
+Imports Microsoft.Practices.CompositeUI
 Imports TALMEBEX.Infrastructure.Interface.Services
 Imports TALMEBEX.Infrastructure.Library
 Imports TALMEBEX.LoginController.Services
 Imports TALMEBEX.Services.SystemAdministration.BusinessObjects
 Imports TALMEBEX.Services.WICAppointmentDetails.BusinessObjects
-Imports TALMEBEX.SystemAdmin.Scheduler.EntityTranslators
+Imports TALMEBEX.SystemAdmin.Scheduler
 Imports TALMEBEX.SystemAdmin.Scheduler.Interface.BusinessEntities
 Imports TALMEBEX.WICAppointmentDetails.Interface.BusinessEntities
 Imports Xunit
@@ -17,20 +18,14 @@ Public Module SchedulerData
     Private _withDeletedRows As Boolean
 
     ''' <summary>
-    ''' A translator service holding the ten translators ModuleController.Run registers, in its order.
+    ''' A translator service as the module leaves it: ModuleInitializer.Load has the module
+    ''' controller register its ten translators.
     ''' </summary>
     Public Function ModuleTranslators() As IEntityTranslatorService
+        Dim root As New WorkItem()
         Dim s As New EntityTranslatorService()
-        s.RegisterEntityTranslator(New MasterScheduleDataSetTranslator())
-        s.RegisterEntityTranslator(New MasterScheduleTranslator())
-        s.RegisterEntityTranslator(New MasterScheduleColumnTranslator())
-        s.RegisterEntityTranslator(New AppointmentTranslator())
-        s.RegisterEntityTranslator(New ScheduleResourceTranslator())
-        s.RegisterEntityTranslator(New TemplateAppointmentTranslator())
-        s.RegisterEntityTranslator(New TemplateDataSetTranslator())
-        s.RegisterEntityTranslator(New TemplateScheduleColumnTranslator())
-        s.RegisterEntityTranslator(New TemplateScheduleTranslator())
-        s.RegisterEntityTranslator(New MasterScheduleUpdateHistoryTranslator())
+        root.Services.Add(Of IEntityTranslatorService)(s)
+        root.Items.AddNew(Of ModuleInitializer)().Load()
         Return s
     End Function
 

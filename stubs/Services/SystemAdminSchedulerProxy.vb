@@ -9,7 +9,7 @@ Namespace SystemAdminSchedulerProxyService.Services
 
     ''' <summary>
     ''' Rows go in and come out as copies, so callers never share objects with the store. Times are
-    ''' kept as sent and returned as UTC.
+    ''' kept and returned in UTC.
     ''' </summary>
     Public Class SystemAdminSchedulerProxy
         Implements ISystemAdminSchedulerProxyService
@@ -123,11 +123,12 @@ Namespace SystemAdminSchedulerProxyService.Services
 
         ''' <summary>
         ''' A deep copy as the store keeps and returns rows: saved (neither new nor changed), with no
-        ''' deleted rows, and times marked UTC.
+        ''' deleted rows, and times in UTC: a local time is converted, the schedule's day is kept as
+        ''' a date.
         ''' </summary>
-        Private Shared Function Copy(ByVal source As Object) As Object
+        Private Shared Function Copy(ByVal source As Object, Optional ByVal isDay As Boolean = False) As Object
             If source Is Nothing OrElse TypeOf source Is String Then Return source
-            If TypeOf source Is Date Then Return Date.SpecifyKind(CDate(source), DateTimeKind.Utc)
+            If TypeOf source Is Date Then Return If(isDay, Date.SpecifyKind(CDate(source), DateTimeKind.Utc), CDate(source).ToUniversalTime())
             Dim type = source.GetType()
             If type.IsArray Then
                 Dim items = DirectCast(source, Array)
@@ -143,7 +144,7 @@ Namespace SystemAdminSchedulerProxyService.Services
                 If p.Name.EndsWith("DeletedList") Then
                     p.SetValue(copied, Array.CreateInstance(p.PropertyType.GetElementType(), 0), Nothing)
                 ElseIf p.Name <> "isNew" AndAlso p.Name <> "isChanged" Then
-                    p.SetValue(copied, Copy(p.GetValue(source, Nothing)), Nothing)
+                    p.SetValue(copied, Copy(p.GetValue(source, Nothing), p.Name = "MasterScheduleDt"), Nothing)
                 End If
             Next
             Return copied
