@@ -6,6 +6,8 @@ Imports DevExpress.Utils.Menu
 Imports DevExpress.XtraScheduler.Drawing
 Imports DevExpress.XtraScheduler.Native
 
+<Assembly: Runtime.CompilerServices.InternalsVisibleTo("TALMEBEX.Tests")>
+
 Namespace DevExpress.XtraScheduler
 
     ''' <summary>
@@ -489,7 +491,7 @@ Namespace DevExpress.XtraScheduler
                 For Each column As SchedulerColumn In info.Columns
                     Dim cell As New Rectangle(column.Bounds.Left, top, column.Bounds.Width, rowHeight)
                     Dim back As Color = If(column.Resource.Color.IsEmpty, BackColor, column.Resource.Color)
-                    If time < view.WorkTime.Start OrElse time >= view.WorkTime.End Then back = ControlPaint.Dark(back, 0.05F)
+                    If time < view.WorkTime.Start OrElse time >= view.WorkTime.End Then back = Color.FromArgb(back.R * 15 \ 16, back.G * 15 \ 16, back.B * 15 \ 16)
                     If column.Resource Is SelectedResource AndAlso column.Date + time >= SelectedInterval.Start AndAlso column.Date + time < SelectedInterval.End Then back = Color.LightSteelBlue
                     Using fill As New SolidBrush(back)
                         g.FillRectangle(fill, cell)
