@@ -472,6 +472,8 @@ Partial Public Class COSTemplateForm
                     _presenter.SelectedClinicId = CType(cboLAClinic.SelectedValue, Guid)
 
                     BindData()
+                    ' Moving the scheduler to the day in BindData cleared the flag.
+                    _changingDates = True
                     UpdateTimeRulerInterval()
                     'collapse the resource so everything is hidden
                     SchedulerControl.Visible = False
@@ -517,6 +519,7 @@ Partial Public Class COSTemplateForm
                 ' Putting the old clinic back raises SelectedValueChanged again, but the ids then
                 ' match and the handler does nothing.
                 cboLAClinic.SelectedValue = _presenter.SelectedClinicId
+                _changingDates = False
             End If
 
         End If
