@@ -73,6 +73,8 @@ Partial Public Class COSTemplateForm
         ' SetSchedulerVisibility shows it afterwards.
         SchedulerControl.Visible = False
         _presenter.OnViewReady()
+        ' The day shown at the start is loaded as a picked day is.
+        SchedulerControl_VisibleIntervalChanged(SchedulerControl, System.EventArgs.Empty)
         SetSchedulerVisibility()
         ' Runs after OnViewReady so the clinic id read from the presenter reflects the data the
         ' presenter has just loaded.

@@ -209,7 +209,7 @@ Partial Public Class COSTemplateForm
                 End If
                 If validOK = False Then
                     err = _presenter.ErrService.GetErrorMessage(9003)
-                    err.PublicErrorDc = String.Format(err.PublicErrorDc, "Holiday Name", "the Holiday Name radio button")
+                    err.PublicErrorDc = String.Format(err.PublicErrorDc, "Holiday Name", "the Holiday radio button")
                     MessageBox.Show(err.PublicErrorDc, "Information", MessageBoxButtons.OK, MessageBoxIcon.Information)
                 End If
             End If
@@ -265,7 +265,7 @@ Partial Public Class COSTemplateForm
                 End If
                 If validOK = False Then
                     err = _presenter.ErrService.GetErrorMessage(9003)
-                    err.PublicErrorDc = String.Format(err.PublicErrorDc, "Holiday Name", "the Holiday Name radio button")
+                    err.PublicErrorDc = String.Format(err.PublicErrorDc, "Holiday Name", "the Holiday radio button")
                     MessageBox.Show(err.PublicErrorDc, "Information", MessageBoxButtons.OK, MessageBoxIcon.Information)
                 End If
             End If
@@ -519,7 +519,7 @@ Partial Public Class COSTemplateForm
 
             SetTemplateModeAppearance()
 
-            _presenter.DisplayErrors(Nothing)
+            If _bsTemplate.Count <> 0 Then _presenter.DisplayErrors(Nothing)
         End If
 
         SchedulerControl.EndUpdate()

@@ -11,7 +11,8 @@ Namespace DevExpress.XtraScheduler
     ''' A month calendar whose selected days are its SchedulerControl's visible days. A click selects
     ''' a day, Shift+click or a drag a run of days; the scheduler then shows them and
     ''' EditDateModified is raised. Each day cell is drawn as the CustomDrawDayNumberCell handlers
-    ''' set its Style, or left blank when they set Handled. The arrows in the title change the month.
+    ''' set its Style, or left blank when they set Handled, and drawn again whenever the scheduler lays
+    ''' its view out. The arrows in the title change the month.
     ''' </summary>
     Public Class DateNavigator
         Inherits Control
@@ -43,9 +44,15 @@ Namespace DevExpress.XtraScheduler
                 Return _scheduler
             End Get
             Set(value As SchedulerControl)
-                If _scheduler IsNot Nothing Then RemoveHandler _scheduler.VisibleIntervalChanged, AddressOf Scheduler_VisibleIntervalChanged
+                If _scheduler IsNot Nothing Then
+                    RemoveHandler _scheduler.VisibleIntervalChanged, AddressOf Scheduler_VisibleIntervalChanged
+                    RemoveHandler _scheduler.LaidOut, AddressOf Scheduler_LaidOut
+                End If
                 _scheduler = value
-                If _scheduler IsNot Nothing Then AddHandler _scheduler.VisibleIntervalChanged, AddressOf Scheduler_VisibleIntervalChanged
+                If _scheduler IsNot Nothing Then
+                    AddHandler _scheduler.VisibleIntervalChanged, AddressOf Scheduler_VisibleIntervalChanged
+                    AddHandler _scheduler.LaidOut, AddressOf Scheduler_LaidOut
+                End If
             End Set
         End Property
 
@@ -88,6 +95,10 @@ Namespace DevExpress.XtraScheduler
 
         Private Sub Scheduler_VisibleIntervalChanged(sender As Object, e As EventArgs)
             Follow(_scheduler.VisibleDays)
+        End Sub
+
+        Private Sub Scheduler_LaidOut(sender As Object, e As EventArgs)
+            Invalidate()
         End Sub
 
         Private ReadOnly Property CellSize As Size

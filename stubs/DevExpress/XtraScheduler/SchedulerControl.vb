@@ -204,9 +204,15 @@ Namespace DevExpress.XtraScheduler
             MyBase.Refresh()
         End Sub
 
+        Friend Event LaidOut As EventHandler
+
+        ''' <summary>
+        ''' Lays the view out again; a linked date navigator redraws its days.
+        ''' </summary>
         Friend Sub LayoutChanged()
             _viewInfo = Nothing
             If _updates = 0 Then Invalidate()
+            RaiseEvent LaidOut(Me, EventArgs.Empty)
         End Sub
 
         Private Sub Storage_Changed(sender As Object, e As EventArgs)
