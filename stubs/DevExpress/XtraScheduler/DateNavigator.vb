@@ -132,6 +132,8 @@ Namespace DevExpress.XtraScheduler
             For i As Integer = 0 To 6
                 g.DrawString(format.ShortestDayNames((i + format.FirstDayOfWeek) Mod 7), Font, SystemBrushes.GrayText, New Rectangle(i * cell.Width, cell.Height, cell.Width, cell.Height), center)
             Next
+            ' The days are drawn from the scheduler's data, which may be mid-change while it is locked.
+            If _scheduler IsNot Nothing AndAlso _scheduler.IsUpdating Then Return
             For i As Integer = 0 To 41
                 Dim day As Date = FirstShown.AddDays(i)
                 Dim bounds As New Rectangle((i Mod 7) * cell.Width, (i \ 7 + 2) * cell.Height, cell.Width, cell.Height)

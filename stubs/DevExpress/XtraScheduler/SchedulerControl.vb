@@ -184,6 +184,12 @@ Namespace DevExpress.XtraScheduler
             If _updates = 0 Then LayoutChanged()
         End Sub
 
+        Friend ReadOnly Property IsUpdating As Boolean
+            Get
+                Return _updates > 0
+            End Get
+        End Property
+
         Public Sub BeginInit() Implements ISupportInitialize.BeginInit
             BeginUpdate()
         End Sub
