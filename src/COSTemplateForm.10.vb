@@ -153,6 +153,10 @@ Partial Public Class COSTemplateForm
     End Sub
 
     Private Sub SetOpenClosedHolidayFromData()
+        ' Showing the stored values must not write them back, nor make records for days that have
+        ' none, through the change handlers.
+        Dim changingDates As Boolean = _changingDates
+        _changingDates = True
         ' Only a single visible day is loaded into the radio buttons and time editors, since
         ' several days may differ.
         If SchedulerControl.ActiveView.GetVisibleIntervals().Count = 1 Then
@@ -195,6 +199,7 @@ Partial Public Class COSTemplateForm
             SetColumnGroupBoxAppearance()
             SetSchedulerVisibility()
         End If
+        _changingDates = changingDates
     End Sub
 
     Private Sub keeperrormessagecodehandy()

@@ -108,6 +108,9 @@ Public Class DayTests
                    screen.cboMode.SelectedIndex = 1
                    Assert.Equal({"This clinic has no templates yet."}, Messages())
                    Assert.False(screen.grpTemplate.Enabled)
+                   screen.cboMode.SelectedIndex = 0
+                   Assert.Empty(screen._presenter.Data.cMasterScheduleList)
+                   Assert.True(screen.rdbClosed.Checked)
                End Sub)
     End Sub
 
@@ -268,28 +271,29 @@ Public Class DayTests
 
     <Fact>
     Public Sub ClearEmptiesThePickedDaysButSkipsBookedOnes()
-        Dim booked = Seed.Slot(D.AddDays(1).AddHours(10), 30, 1, booked:=True)
-        SaveMasterSchedule({Seed.Resource("Nurse Amy")}, {Seed.OpenDay(D, 8, 17, 1), Seed.OpenDay(D.AddDays(1), 8, 17, 1)}, {Seed.Slot(D.AddHours(9), 30, 1), booked})
+        Dim booked = Seed.Slot(D.AddDays(2).AddHours(10), 30, 1, booked:=True)
+        SaveMasterSchedule({Seed.Resource("Nurse Amy")}, {Seed.OpenDay(D.AddDays(1), 8, 17, 1), Seed.OpenDay(D.AddDays(2), 8, 17, 1)}, {Seed.Slot(D.AddDays(1).AddHours(9), 30, 1), booked})
         Ui.Run(Sub()
                    Dim screen = OpenWatched()
                    Pick(screen, D, D.AddDays(2))
                    Ui.AnswerMessageBox(DialogResult.Cancel)
                    screen.btnClear.PerformClick()
-                   Assert.Single(Day(screen, D).cMasterScheduleColumnList)
-                   Assert.Equal("Black bold", Drawn(screen, D))
+                   Assert.Single(Day(screen, D.AddDays(1)).cMasterScheduleColumnList)
+                   Assert.Equal("Black bold", Drawn(screen, D.AddDays(1)))
                    Dim shown = Ui.AnswerMessageBox(DialogResult.OK)
                    screen.btnClear.PerformClick()
                    Assert.Equal({"Confirm Clear", "Clear the selected day(s)? Their resource columns and appointment slots will be removed."}, {shown.Caption, shown.Text})
-                   Assert.Equal({SkippedMessage(D.AddDays(1))}, Messages())
-                   Assert.Equal("Cleared", Day(screen, D).ClosedReason)
-                   Assert.Empty(Day(screen, D).cMasterScheduleColumnList)
+                   Assert.Equal({SkippedMessage(D.AddDays(2))}, Messages())
+                   Assert.Equal("Cleared", Day(screen, D.AddDays(1)).ClosedReason)
+                   Assert.Empty(Day(screen, D.AddDays(1)).cMasterScheduleColumnList)
                    Assert.Single(screen._presenter.Data.cAppointmentDeletedList)
                    Assert.Equal({booked.ID}, screen._presenter.Data.cAppointmentList.Select(Function(a) a.ID))
-                   Assert.Single(Day(screen, D.AddDays(1)).cMasterScheduleColumnList)
-                   Assert.Null(Day(screen, D.AddDays(2)))
+                   Assert.Single(Day(screen, D.AddDays(2)).cMasterScheduleColumnList)
+                   Assert.Null(Day(screen, D))
+                   Assert.Equal({"Red", "Red"}, {Drawn(screen, D), Drawn(screen, D.AddDays(1))})
+                   Pick(screen, D.AddDays(1))
                    Assert.True(screen.rdbClosed.Checked)
                    Assert.Equal("Cleared", screen.txtClosedReason.Text)
-                   Assert.Equal("Red", Drawn(screen, D))
                End Sub)
     End Sub
 

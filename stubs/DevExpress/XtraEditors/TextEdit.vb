@@ -139,9 +139,13 @@ Namespace DevExpress.XtraEditors
             If Box IsNot Nothing Then Box.ForeColor = ForeColor
         End Sub
 
+        ''' <summary>
+        ''' Back to the inherited colour; the text box is given it outright, as resetting alone leaves
+        ''' the text it holds in the old colour.
+        ''' </summary>
         Public Overrides Sub ResetForeColor()
             MyBase.ResetForeColor()
-            Box.ResetForeColor()
+            Box.ForeColor = ForeColor
         End Sub
 
         Protected Overrides Sub OnBackColorChanged(e As EventArgs)
