@@ -270,6 +270,27 @@ Public Class DayTests
     End Sub
 
     <Fact>
+    Public Sub TheTemplatesStateAndHoursKeepItsSlotsInside()
+        SaveMasterSchedule({Seed.Resource("Nurse Amy")}, {})
+        Dim morning = Seed.Template("Morning", 8, 12, 1)
+        Seed.TemplateSlot(morning, 9, 30, 1)
+        SaveTemplates(morning)
+        Ui.Run(Sub()
+                   Dim screen = OpenScreen()
+                   screen.cboMode.SelectedIndex = 1
+                   screen.rdbClosed.PerformClick()
+                   Assert.Equal({"The template has appointment slots and cannot be closed. Delete its slots first."}, Messages())
+                   Assert.True(screen.rdbOpen.Checked)
+                   screen.TimeEditOpen.Text = "11:00 AM"
+                   Assert.Equal({"The open time 11:00 AM would leave appointment slots before it on the template. Move or delete those slots first."}, Messages())
+                   screen.TimeEditOpen.Text = "09:30 AM"
+                   Dim template = screen._presenter.TemplateData.cTemplateScheduleList.Single()
+                   Assert.Equal({New TimeSpan(9, 30, 0), TimeSpan.FromHours(12)}, {template.OpenTime.Value.TimeOfDay, template.CloseTime.Value.TimeOfDay})
+                   Assert.True(String.IsNullOrEmpty(template.ClosedReason))
+               End Sub)
+    End Sub
+
+    <Fact>
     Public Sub ClearEmptiesThePickedDaysButSkipsBookedOnes()
         Dim booked = Seed.Slot(D.AddDays(2).AddHours(10), 30, 1, booked:=True)
         SaveMasterSchedule({Seed.Resource("Nurse Amy")}, {Seed.OpenDay(D.AddDays(1), 8, 17, 1), Seed.OpenDay(D.AddDays(2), 8, 17, 1)}, {Seed.Slot(D.AddDays(1).AddHours(9), 30, 1), booked})
