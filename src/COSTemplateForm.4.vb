@@ -680,6 +680,146 @@ Partial Public Class COSTemplateForm
         End If
     End Sub
 
+    ''' <summary>
+    ''' In template mode the chosen template is shown: its status, hours, columns and slots. The
+    ''' flags keep the text and time handlers from writing the shown values back.
+    ''' </summary>
+    Private Sub _bsTemplate_CurrentChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles _bsTemplate.CurrentChanged
+        If Not (_starting Or _masterScheduleMode) Then
+            _changingTemplates = True
+            _changingDates = True
+            BindTemplateAppointments()
+            SchedulerStorage1.RefreshData()
+            SetTemplateModeAppearance()
+            _changingDates = False
+            _changingTemplates = False
+        End If
+    End Sub
+
+    Private Sub btnSaveAsTemplate_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnSaveAsTemplate.Click
+        Dim day As Date = GetSelectedDay().Date
+        ' A day with no record is closed, as in the copy.
+        Dim ms As cMasterSchedule = If(GetMasterScheduleRecordForADay(day), New cMasterSchedule With {.ClosedReason = "Closed"})
+        AddTemplateFrom(ms, ms.cMasterScheduleColumnList.Select(Function(c) c.SR_ID), GetAppointmentsForADay(day).Cast(Of cAppointment).Where(Function(a) Not a.IsARealAppointment))
+    End Sub
+
+    Private Sub btnTemplateSaveas_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnTemplateSaveas.Click
+        Dim template As cTemplateSchedule = CType(_bsTemplate.Current, cTemplateSchedule)
+        AddTemplateFrom(template, template.cTemplateScheduleColumnList.Select(Function(c) c.SR_ID), template.cTemplateAppointmentList)
+    End Sub
+
+    ''' <summary>
+    ''' Asks for a name and adds a template, made current, with the status, hours, resource columns
+    ''' and slots of the day or template model. Nothing is added when the name is cancelled.
+    ''' </summary>
+    Private Sub AddTemplateFrom(ByVal model As cScheduleDay, ByVal resourceIds As IEnumerable(Of Integer), ByVal slots As IEnumerable)
+        Dim name As String = Nothing
+        Using popup As New TemplateNamePopup
+            popup.Owner = Me
+            If popup.ShowDialog() = Windows.Forms.DialogResult.OK Then name = popup.templateName
+        End Using
+        If name Is Nothing Then Return
+
+        Dim template As cTemplateSchedule = _presenter.CreateNewTemplateSchedule()
+        template.Name = name
+        CopyDay(model, template, CDate("1/1/1900"))
+        For Each id As Integer In resourceIds
+            Dim col As cTemplateScheduleColumn = _presenter.CreateNewTemplateScheduleColumn()
+            col.SR_ID = id
+            col.TS_Id = template.Id
+            template.cTemplateScheduleColumnList.Add(col)
+        Next
+        For Each slot As cScheduleSlot In slots
+            Dim newSlot As cTemplateAppointment = _presenter.CreateNewTemplateAppointment()
+            CopySlot(slot, newSlot, CDate("1/1/1900"))
+            newSlot.TS_ID = template.Id
+            template.cTemplateAppointmentList.Add(newSlot)
+        Next
+        _bsTemplate.Position = _bsTemplate.Add(template)
+        SetTemplateGroupboxAppearance()
+    End Sub
+
+    ''' <summary>
+    ''' Gives every visible day the status, hours, columns and slots of the selected template, in
+    ''' place of its own. A day holding real appointments is left as it is and reported (5021).
+    ''' </summary>
+    Private Sub btnTemplateApply_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnTemplateApply.Click
+        Dim template As cTemplateSchedule = CType(_bsTemplate.Current, cTemplateSchedule)
+        Dim errorlist As New ClientList(Of cErrorMessage)
+        For Each item As TimeInterval In SchedulerControl.ActiveView.GetVisibleIntervals
+            Dim day As DateTime = item.Start.Date
+            If AreRealApptsOnDay(day) Then
+                Dim err As cErrorMessage = _presenter.ErrService.GetErrorMessage(5021)
+                err.PublicErrorDc = String.Format(err.PublicErrorDc, day.ToShortDateString())
+                errorlist.Add(err)
+                Continue For
+            End If
+            Dim ms As cMasterSchedule = GetMasterScheduleRecordForADay(day)
+            If ms Is Nothing Then
+                ms = _presenter.CreateNewMasterSchedule()
+                ms.MasterScheduleDt = day
+                ms.MasterScheduleDtDate = day
+                _bsMasterSchedule.Add(ms)
+            Else
+                DeleteAppointmentsForADay(day)
+                DeleteMasterScheduleColumnsForADay(ms)
+            End If
+            CopyDay(template, ms, day)
+            For Each templateCol As cTemplateScheduleColumn In template.cTemplateScheduleColumnList
+                Dim col As cMasterScheduleColumn = _presenter.CreateNewMasterScheduleColumn()
+                col.SR_ID = templateCol.SR_ID
+                col.MS_Id = ms.Id
+                col.DisplayText = GetResource(templateCol.SR_ID).Caption
+                ms.cMasterScheduleColumnList.Add(col)
+            Next
+            For Each slot As cTemplateAppointment In template.cTemplateAppointmentList
+                Dim appt As cAppointment = _presenter.CreateNewAppointment()
+                CopySlot(slot, appt, day)
+                _presenter.Data.cAppointmentList.Add(appt)
+            Next
+        Next
+
+        _bsAppointment.ResetBindings(False)
+        SchedulerStorage1.RefreshData()
+        _changingDates = True
+        _currentMasterScheduleRecord = GetMasterScheduleRecordForADay(GetSelectedDay())
+        ResetDaySelected(GetSelectedDay())
+        _changingDates = False
+        DateNavigator1.Refresh()
+        _presenter.DisplayErrors(errorlist)
+    End Sub
+
+    ''' <summary>
+    ''' Gives target the status of model and its hours on the day d.
+    ''' </summary>
+    Private Sub CopyDay(ByVal model As cScheduleDay, ByVal target As cScheduleDay, ByVal d As Date)
+        target.ClosedReason = model.ClosedReason
+        target.HolidayName = model.HolidayName
+        target.OpenTimeDateTime = d.Date + model.OpenTimeDateTime.TimeOfDay
+        target.CloseTimeDateTime = d.Date + model.CloseTimeDateTime.TimeOfDay
+    End Sub
+
+    ''' <summary>
+    ''' Gives target the resource, types, subject and overbooking of model and its times on the day d.
+    ''' </summary>
+    Private Sub CopySlot(ByVal model As cScheduleSlot, ByVal target As cScheduleSlot, ByVal d As Date)
+        target.Resource_ID = model.Resource_ID
+        target.AppointmentTypeCd = model.AppointmentTypeCd
+        target.WICAppointmentTypeCd = model.WICAppointmentTypeCd
+        target.Subject = model.Subject
+        target.OverBookAllowIn = model.OverBookAllowIn
+        target.StartTimeDateTime = d.Date + model.StartTimeDateTime.TimeOfDay
+        target.EndTimeDateTime = d.Date + model.EndTimeDateTime.TimeOfDay
+    End Sub
+
+    Private Sub btnTemplateDelete_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnTemplateDelete.Click
+        _presenter.DeleteTemplateSchedule(CType(_bsTemplate.Current, cTemplateSchedule))
+        ' The combo can drop its selection on a reset, and an emptied list raises no CurrentChanged.
+        _bsTemplate.ResetBindings(False)
+        cboTemplate.SelectedIndex = _bsTemplate.Position
+        _bsTemplate_CurrentChanged(sender, e)
+    End Sub
+
     Private Sub ButtonTemplateEdit_Click(ByVal sender As Object, ByVal e As System.EventArgs)
         SetMode()
     End Sub
