@@ -681,17 +681,14 @@ Partial Public Class COSTemplateForm
     End Sub
 
     ''' <summary>
-    ''' In template mode the chosen template is shown: its status, hours, columns and slots. The
-    ''' flags keep the text and time handlers from writing the shown values back.
+    ''' In template mode the chosen template is shown: its status, hours, columns and slots.
     ''' </summary>
     Private Sub _bsTemplate_CurrentChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles _bsTemplate.CurrentChanged
         If Not (_starting Or _masterScheduleMode) Then
             _changingTemplates = True
-            _changingDates = True
             BindTemplateAppointments()
             SchedulerStorage1.RefreshData()
             SetTemplateModeAppearance()
-            _changingDates = False
             _changingTemplates = False
         End If
     End Sub
@@ -781,10 +778,8 @@ Partial Public Class COSTemplateForm
 
         _bsAppointment.ResetBindings(False)
         SchedulerStorage1.RefreshData()
-        _changingDates = True
         _currentMasterScheduleRecord = GetMasterScheduleRecordForADay(GetSelectedDay())
         ResetDaySelected(GetSelectedDay())
-        _changingDates = False
         DateNavigator1.Refresh()
         _presenter.DisplayErrors(errorlist)
     End Sub
