@@ -471,10 +471,9 @@ Partial Public Class COSTemplateForm
 
         If _starting = False AndAlso _changingDates = False AndAlso _bsStaffPerson.Count <> 0 Then
 
-            ' Names longer than 50 characters are cut to their first 49. Example: a 60-character
-            ' name keeps characters 0 to 48.
+            ' Names longer than 50 characters, the most the name box holds, are cut to their first 50.
             If cboStaffPerson.Text.Length > 50 Then
-                txtResourceName.Text = cboStaffPerson.Text.Substring(0, 49)
+                txtResourceName.Text = cboStaffPerson.Text.Substring(0, 50)
             Else
                 txtResourceName.Text = cboStaffPerson.Text
             End If

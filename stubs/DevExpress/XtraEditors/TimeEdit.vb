@@ -6,7 +6,8 @@ Namespace DevExpress.XtraEditors
     ''' <summary>
     ''' A time of day typed in the text box, or stepped with the Up/Down keys (hours with the caret
     ''' in the first two characters, else minutes). EditValue is a Date whose date part is kept
-    ''' when the time changes; a TimeSpan given to it counts from Date.MinValue. Empty text is midnight.
+    ''' when the time changes, or a TimeSpan given to it, which Time counts from Date.MinValue.
+    ''' Empty text is midnight.
     ''' </summary>
     Public Class TimeEdit
         Inherits TextEdit
@@ -19,6 +20,7 @@ Namespace DevExpress.XtraEditors
 
         Public Property Time As Date
             Get
+                If TypeOf EditValue Is TimeSpan Then Return Date.MinValue.Add(CType(EditValue, TimeSpan))
                 Return If(TypeOf EditValue Is Date, CDate(EditValue), Date.MinValue)
             End Get
             Set(value As Date)
@@ -38,7 +40,6 @@ Namespace DevExpress.XtraEditors
 
         Protected Overrides Function ConvertValue(value As Object) As Object
             Dim parsed As Object = Nothing
-            If TypeOf value Is TimeSpan Then Return Date.MinValue.Add(CType(value, TimeSpan))
             If TypeOf value Is String AndAlso TryParse(CStr(value), parsed) Then Return parsed
             Return value
         End Function
@@ -56,6 +57,7 @@ Namespace DevExpress.XtraEditors
         End Function
 
         Protected Overrides Function FormatValue(value As Object) As String
+            If TypeOf value Is TimeSpan Then value = Date.MinValue.Add(CType(value, TimeSpan))
             Return If(TypeOf value Is Date, CDate(value).ToString(Properties.ShownFormat("t")), "")
         End Function
 

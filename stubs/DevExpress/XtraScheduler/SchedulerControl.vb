@@ -244,6 +244,20 @@ Namespace DevExpress.XtraScheduler
         End Sub
 
         ''' <summary>
+        ''' Clicks, or double-clicks, the left button at the time in the column of the resource
+        ''' with that id: on the cell there, or on an appointment drawn over it.
+        ''' </summary>
+        Friend Sub ClickCell(time As Date, resourceId As Object, Optional twice As Boolean = False)
+            Dim column As SchedulerColumn = ViewInfo.Columns.First(Function(c) c.Date = time.Date AndAlso Equals(c.Resource.Id, resourceId))
+            For clicks As Integer = 1 To If(twice, 2, 1)
+                Dim at As New MouseEventArgs(MouseButtons.Left, clicks, column.Bounds.Left + 4, ViewInfo.RowTop(time.TimeOfDay) + 1, 0)
+                OnMouseDown(at)
+                OnMouseUp(at)
+                If clicks = 2 Then OnMouseDoubleClick(at)
+            Next
+        End Sub
+
+        ''' <summary>
         ''' Opens the appointment form for a new appointment in the selected interval and resource;
         ''' the form adds it to the storage.
         ''' </summary>
