@@ -6,8 +6,6 @@ Imports DevExpress.Utils.Menu
 Imports DevExpress.XtraScheduler.Drawing
 Imports DevExpress.XtraScheduler.Native
 
-<Assembly: Runtime.CompilerServices.InternalsVisibleTo("TALMEBEX.Tests")>
-
 Namespace DevExpress.XtraScheduler
 
     ''' <summary>
