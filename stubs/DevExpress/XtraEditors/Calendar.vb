@@ -29,8 +29,6 @@ Namespace DevExpress.XtraEditors.Calendar
     Public Class CalendarControl
         Inherits Control
 
-        Private Const CellWidth As Integer = 28
-        Private Const CellHeight As Integer = 20
         Private _date As Date = Date.Today
         Private _month As Date = New Date(Date.Today.Year, Date.Today.Month, 1)
 
@@ -41,7 +39,7 @@ Namespace DevExpress.XtraEditors.Calendar
         Public Sub New()
             SetStyle(ControlStyles.AllPaintingInWmPaint Or ControlStyles.OptimizedDoubleBuffer Or ControlStyles.Selectable, True)
             BackColor = SystemColors.Window
-            Size = New Size(CellWidth * 7, CellHeight * 8)
+            Size = New Size(7 * 28, 8 * 20)
         End Sub
 
         Public Property MinValue As Date = Date.MinValue
@@ -60,54 +58,21 @@ Namespace DevExpress.XtraEditors.Calendar
             End Set
         End Property
 
-        Private ReadOnly Property FirstShown As Date
-            Get
-                Dim offset As Integer = (7 + _month.DayOfWeek - CultureInfo.CurrentCulture.DateTimeFormat.FirstDayOfWeek) Mod 7
-                Return If(_month.Ticks >= offset * TimeSpan.TicksPerDay, _month.AddDays(-offset), _month)
-            End Get
-        End Property
-
-        Private Function CellBounds(index As Integer) As Rectangle
-            Return New Rectangle((index Mod 7) * CellWidth, (index \ 7 + 2) * CellHeight, CellWidth, CellHeight)
-        End Function
-
         Protected Overrides Sub OnPaint(e As PaintEventArgs)
-            Dim g As Graphics = e.Graphics
-            Dim center As New StringFormat With {.Alignment = StringAlignment.Center, .LineAlignment = StringAlignment.Center}
-            Dim title As New Rectangle(0, 0, Width, CellHeight)
-            g.FillRectangle(SystemBrushes.Control, title)
-            g.DrawString("<", Font, SystemBrushes.ControlText, New Rectangle(0, 0, CellWidth, CellHeight), center)
-            g.DrawString(">", Font, SystemBrushes.ControlText, New Rectangle(Width - CellWidth, 0, CellWidth, CellHeight), center)
-            g.DrawString(_month.ToString("MMMM yyyy"), Font, SystemBrushes.ControlText, title, center)
-            Dim names As String() = CultureInfo.CurrentCulture.DateTimeFormat.ShortestDayNames
-            For i As Integer = 0 To 6
-                Dim name As String = names((i + CultureInfo.CurrentCulture.DateTimeFormat.FirstDayOfWeek) Mod 7)
-                g.DrawString(name, Font, SystemBrushes.GrayText, New Rectangle(i * CellWidth, CellHeight, CellWidth, CellHeight), center)
-            Next
-            For i As Integer = 0 To 41
-                Dim day As Date = FirstShown.AddDays(i)
-                Dim cell As Rectangle = CellBounds(i)
-                Dim style As New AppearanceObject With {.Font = Font, .BackColor = If(day = _date.Date, Color.LightSteelBlue, BackColor),
-                    .ForeColor = If(day.Month = _month.Month, ForeColor, SystemColors.GrayText)}
-                Dim args As New CustomDrawDayNumberCellEventArgs(day, style)
-                RaiseEvent CustomDrawDayNumberCell(Me, args)
-                If args.Handled Then Continue For
-                Using back As New SolidBrush(style.BackColor), fore As New SolidBrush(style.ForeColor)
-                    g.FillRectangle(back, cell)
-                    g.DrawString(day.Day.ToString(), style.Font, fore, cell, center)
-                End Using
-                If day = Date.Today Then g.DrawRectangle(Pens.Firebrick, cell.X, cell.Y, cell.Width - 1, cell.Height - 1)
-            Next
+            MonthGrid.PaintTitle(e.Graphics, Me, _month)
+            MonthGrid.PaintDays(e.Graphics, Me, _month, Function(day) day = _date.Date, Sub(args) RaiseEvent CustomDrawDayNumberCell(Me, args))
         End Sub
 
         Protected Overrides Sub OnMouseDown(e As MouseEventArgs)
             MyBase.OnMouseDown(e)
             Focus()
-            If e.Y < CellHeight Then
-                If e.X < CellWidth Then ShowMonth(-1)
-                If e.X >= Width - CellWidth Then ShowMonth(1)
-            ElseIf e.Y >= 2 * CellHeight AndAlso e.X < 7 * CellWidth Then
-                Pick(FirstShown.AddDays((e.Y \ CellHeight - 2) * 7 + e.X \ CellWidth), True)
+            Dim cell As Size = MonthGrid.CellSize(Me)
+            If e.Y < cell.Height Then
+                If e.X < cell.Width Then ShowMonth(-1)
+                If e.X >= Width - cell.Width Then ShowMonth(1)
+            Else
+                Dim day As Date? = MonthGrid.DayAt(Me, _month, e.Location)
+                If day IsNot Nothing Then Pick(day.Value, True)
             End If
         End Sub
 
@@ -140,5 +105,72 @@ Namespace DevExpress.XtraEditors.Calendar
         End Sub
 
     End Class
+
+    ''' <summary>
+    ''' The month grid the calendar and the date navigator draw: a title row with the month between
+    ''' previous/next arrows, a row of day names, then six weeks of day cells; the eight rows and
+    ''' seven columns fill the control.
+    ''' </summary>
+    Friend Module MonthGrid
+
+        Private ReadOnly Center As New StringFormat With {.Alignment = StringAlignment.Center, .LineAlignment = StringAlignment.Center}
+
+        Public Function CellSize(owner As Control) As Size
+            Return New Size(owner.ClientSize.Width \ 7, owner.ClientSize.Height \ 8)
+        End Function
+
+        ''' <summary>
+        ''' The first day shown for a month: the start of the week that holds its first day.
+        ''' </summary>
+        Private Function FirstShown(month As Date) As Date
+            Dim offset As Integer = (7 + month.DayOfWeek - CultureInfo.CurrentCulture.DateTimeFormat.FirstDayOfWeek) Mod 7
+            Return If(month.Ticks >= offset * TimeSpan.TicksPerDay, month.AddDays(-offset), month)
+        End Function
+
+        ''' <summary>
+        ''' The day under a point, or Nothing outside the day cells.
+        ''' </summary>
+        Public Function DayAt(owner As Control, month As Date, pt As Point) As Date?
+            Dim cell As Size = CellSize(owner)
+            Dim row As Integer = pt.Y \ cell.Height - 2, col As Integer = pt.X \ cell.Width
+            If row < 0 OrElse row > 5 OrElse col > 6 Then Return Nothing
+            Return FirstShown(month).AddDays(row * 7 + col)
+        End Function
+
+        Public Sub PaintTitle(g As Graphics, owner As Control, month As Date)
+            Dim cell As Size = CellSize(owner)
+            Dim title As New Rectangle(0, 0, owner.ClientSize.Width, cell.Height)
+            g.FillRectangle(SystemBrushes.Control, title)
+            g.DrawString(month.ToString("MMMM yyyy"), owner.Font, SystemBrushes.ControlText, title, Center)
+            g.DrawString("<", owner.Font, SystemBrushes.ControlText, New Rectangle(0, 0, cell.Width, cell.Height), Center)
+            g.DrawString(">", owner.Font, SystemBrushes.ControlText, New Rectangle(owner.ClientSize.Width - cell.Width, 0, cell.Width, cell.Height), Center)
+            Dim format As DateTimeFormatInfo = CultureInfo.CurrentCulture.DateTimeFormat
+            For i As Integer = 0 To 6
+                g.DrawString(format.ShortestDayNames((i + format.FirstDayOfWeek) Mod 7), owner.Font, SystemBrushes.GrayText, New Rectangle(i * cell.Width, cell.Height, cell.Width, cell.Height), Center)
+            Next
+        End Sub
+
+        ''' <summary>
+        ''' Draws each day cell as the handlers raise calls set its Style, or leaves it blank when they set Handled.
+        ''' </summary>
+        Public Sub PaintDays(g As Graphics, owner As Control, month As Date, isSelected As Func(Of Date, Boolean), raise As Action(Of CustomDrawDayNumberCellEventArgs))
+            Dim cell As Size = CellSize(owner)
+            For i As Integer = 0 To 41
+                Dim day As Date = FirstShown(month).AddDays(i)
+                Dim bounds As New Rectangle((i Mod 7) * cell.Width, (i \ 7 + 2) * cell.Height, cell.Width, cell.Height)
+                Dim style As New AppearanceObject With {.Font = owner.Font, .BackColor = If(isSelected(day), Color.LightSteelBlue, owner.BackColor),
+                    .ForeColor = If(day.Month = month.Month, owner.ForeColor, SystemColors.GrayText)}
+                Dim args As New CustomDrawDayNumberCellEventArgs(day, style)
+                raise(args)
+                If args.Handled Then Continue For
+                Using back As New SolidBrush(style.BackColor), fore As New SolidBrush(style.ForeColor)
+                    g.FillRectangle(back, bounds)
+                    g.DrawString(day.Day.ToString(), style.Font, fore, bounds, Center)
+                End Using
+                If day = Date.Today Then g.DrawRectangle(Pens.Firebrick, bounds.X, bounds.Y, bounds.Width - 1, bounds.Height - 1)
+            Next
+        End Sub
+
+    End Module
 
 End Namespace

@@ -1,8 +1,6 @@
 ' Stands in for DevExpress: the date navigator of DevExpress.XtraScheduler.
 Imports System.ComponentModel
-Imports System.Globalization
 Imports DevExpress.LookAndFeel
-Imports DevExpress.Utils
 Imports DevExpress.XtraEditors.Calendar
 
 Namespace DevExpress.XtraScheduler
@@ -101,65 +99,25 @@ Namespace DevExpress.XtraScheduler
             Invalidate()
         End Sub
 
-        Private ReadOnly Property CellSize As Size
-            Get
-                Return New Size(ClientSize.Width \ 7, ClientSize.Height \ 8)
-            End Get
-        End Property
-
-        Private ReadOnly Property FirstShown As Date
-            Get
-                Return _month.AddDays(-((7 + _month.DayOfWeek - CultureInfo.CurrentCulture.DateTimeFormat.FirstDayOfWeek) Mod 7))
-            End Get
-        End Property
-
-        Private Function DayAt(pt As Point) As Date?
-            Dim row As Integer = pt.Y \ CellSize.Height - 2, col As Integer = pt.X \ CellSize.Width
-            If row < 0 OrElse row > 5 OrElse col > 6 Then Return Nothing
-            Return FirstShown.AddDays(row * 7 + col)
-        End Function
-
         Protected Overrides Sub OnPaint(e As PaintEventArgs)
             MyBase.OnPaint(e)
-            Dim g As Graphics = e.Graphics, cell As Size = CellSize
-            Dim center As New StringFormat With {.Alignment = StringAlignment.Center, .LineAlignment = StringAlignment.Center}
-            Dim title As New Rectangle(0, 0, ClientSize.Width, cell.Height)
-            g.FillRectangle(SystemBrushes.Control, title)
-            g.DrawString(_month.ToString("MMMM yyyy"), Font, SystemBrushes.ControlText, title, center)
-            g.DrawString("<", Font, SystemBrushes.ControlText, New Rectangle(0, 0, cell.Width, cell.Height), center)
-            g.DrawString(">", Font, SystemBrushes.ControlText, New Rectangle(ClientSize.Width - cell.Width, 0, cell.Width, cell.Height), center)
-            Dim format As DateTimeFormatInfo = CultureInfo.CurrentCulture.DateTimeFormat
-            For i As Integer = 0 To 6
-                g.DrawString(format.ShortestDayNames((i + format.FirstDayOfWeek) Mod 7), Font, SystemBrushes.GrayText, New Rectangle(i * cell.Width, cell.Height, cell.Width, cell.Height), center)
-            Next
+            MonthGrid.PaintTitle(e.Graphics, Me, _month)
             ' The days are drawn from the scheduler's data, which may be mid-change while it is locked.
             If _scheduler IsNot Nothing AndAlso _scheduler.IsUpdating Then Return
-            For i As Integer = 0 To 41
-                Dim day As Date = FirstShown.AddDays(i)
-                Dim bounds As New Rectangle((i Mod 7) * cell.Width, (i \ 7 + 2) * cell.Height, cell.Width, cell.Height)
-                Dim style As New AppearanceObject With {.Font = Font, .BackColor = If(_selected.Contains(day), Color.LightSteelBlue, BackColor),
-                    .ForeColor = If(day.Month = _month.Month, ForeColor, SystemColors.GrayText)}
-                Dim args As New CustomDrawDayNumberCellEventArgs(day, style)
-                RaiseEvent CustomDrawDayNumberCell(Me, args)
-                If args.Handled Then Continue For
-                Using back As New SolidBrush(style.BackColor), fore As New SolidBrush(style.ForeColor)
-                    g.FillRectangle(back, bounds)
-                    g.DrawString(day.Day.ToString(), style.Font, fore, bounds, center)
-                End Using
-                If day = Date.Today Then g.DrawRectangle(Pens.Firebrick, bounds.X, bounds.Y, bounds.Width - 1, bounds.Height - 1)
-            Next
+            MonthGrid.PaintDays(e.Graphics, Me, _month, AddressOf _selected.Contains, Sub(args) RaiseEvent CustomDrawDayNumberCell(Me, args))
         End Sub
 
         Protected Overrides Sub OnMouseDown(e As MouseEventArgs)
             MyBase.OnMouseDown(e)
             If e.Button <> MouseButtons.Left Then Return
-            If e.Y < CellSize.Height Then
-                If e.X < CellSize.Width Then _month = _month.AddMonths(-1)
-                If e.X >= ClientSize.Width - CellSize.Width Then _month = _month.AddMonths(1)
+            Dim cell As Size = MonthGrid.CellSize(Me)
+            If e.Y < cell.Height Then
+                If e.X < cell.Width Then _month = _month.AddMonths(-1)
+                If e.X >= ClientSize.Width - cell.Width Then _month = _month.AddMonths(1)
                 Invalidate()
                 Return
             End If
-            Dim day As Date? = DayAt(e.Location)
+            Dim day As Date? = MonthGrid.DayAt(Me, _month, e.Location)
             If day Is Nothing Then Return
             If (ModifierKeys And Keys.Shift) <> Keys.Shift Then _anchor = day.Value
             _selecting = True
@@ -168,7 +126,7 @@ Namespace DevExpress.XtraScheduler
 
         Protected Overrides Sub OnMouseMove(e As MouseEventArgs)
             MyBase.OnMouseMove(e)
-            Dim day As Date? = DayAt(e.Location)
+            Dim day As Date? = MonthGrid.DayAt(Me, _month, e.Location)
             If _selecting AndAlso day IsNot Nothing Then SelectUpTo(day.Value)
         End Sub
 
