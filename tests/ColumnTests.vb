@@ -1,4 +1,3 @@
-Imports DevExpress.XtraScheduler
 Imports TALMEBEX.SystemAdmin.Scheduler
 Imports TALMEBEX.SystemAdmin.Scheduler.Interface.BusinessEntities
 Imports Xunit
@@ -8,26 +7,6 @@ Public Class ColumnTests
     Inherits ScreenTest
 
     Private Shared ReadOnly D As Date = Date.Today.AddDays(1)
-
-    Private Shared Function Scheduler(screen As COSTemplateForm) As SchedulerControl
-        Return screen.Controls.Find("SchedulerControl", True).OfType(Of SchedulerControl)().Single()
-    End Function
-
-    Private Shared Function Columns(screen As COSTemplateForm) As String()
-        Return Scheduler(screen).ViewInfo.Columns.Select(Function(c) c.Resource.Caption).ToArray()
-    End Function
-
-    Private Function Messages() As String()
-        Return Window.Messages.Items.Cast(Of String)().ToArray()
-    End Function
-
-    Private Shared Function Day(screen As COSTemplateForm, d As Date) As cMasterSchedule
-        Return screen._presenter.Data.cMasterScheduleList.SingleOrDefault(Function(m) m.MasterScheduleDtDate = d)
-    End Function
-
-    Private Shared Sub Pick(screen As COSTemplateForm, d As Date)
-        screen.DateNavigator1.SelectDays(d, d)
-    End Sub
 
     Private Shared Sub AnswerJustForToday()
         Ui.Answer(Of ColumnChangePopup)(Sub(p)
@@ -40,8 +19,7 @@ Public Class ColumnTests
     Public Sub AddColumnJustForToday()
         SaveMasterSchedule({Seed.Resource("Nurse Amy"), Seed.Resource("Room 2")}, {Seed.OpenDay(D, 8, 17, 1), Seed.OpenDay(D.AddDays(1), 8, 17, 1)})
         Ui.Run(Sub()
-                   Dim screen = OpenScreen()
-                   Pick(screen, D)
+                   Dim screen = OpenOn(D)
                    Assert.Equal({"Nurse Amy"}, Columns(screen))
                    screen.cboResource.SelectedIndex = 1
                    Assert.True(screen.btnAddColumn.Enabled)
@@ -60,8 +38,7 @@ Public Class ColumnTests
         SaveMasterSchedule({Seed.Resource("Nurse Amy"), Seed.Resource("Room 2")}, {Seed.OpenDay(D, 8, 17, 1, 2), Seed.OpenDay(D.AddDays(1), 8, 17, 1, 2), Seed.OpenDay(D.AddDays(2), 8, 17, 1, 2)},
                            {Seed.Slot(D.AddHours(9), 30, 2)})
         Ui.Run(Sub()
-                   Dim screen = OpenScreen()
-                   Pick(screen, D.AddDays(1))
+                   Dim screen = OpenOn(D.AddDays(1))
                    screen.cboResource.SelectedIndex = 1
                    Ui.Answer(Of ColumnChangePopup)(
                        Sub(p)
@@ -101,8 +78,7 @@ Public Class ColumnTests
     Public Sub TheColumnChangeRangeIsCheckedBeforeTheDialogCloses()
         SaveMasterSchedule({Seed.Resource("Nurse Amy"), Seed.Resource("Room 2")}, {Seed.OpenDay(D, 8, 17, 1)})
         Ui.Run(Sub()
-                   Dim screen = OpenScreen()
-                   Pick(screen, D)
+                   Dim screen = OpenOn(D)
                    screen.cboResource.SelectedIndex = 1
                    Ui.Answer(Of ColumnChangePopup)(
                        Sub(p)
@@ -137,8 +113,7 @@ Public Class ColumnTests
     Public Sub AddColumnOnAllFutureDatesSkipsClosedDays()
         SaveMasterSchedule({Seed.Resource("Nurse Amy"), Seed.Resource("Room 2")}, {Seed.OpenDay(D, 8, 17, 1), Seed.OpenDay(D.AddDays(3), 8, 17, 1), Seed.OpenDay(D.AddYears(1).AddDays(1), 8, 17, 1)})
         Ui.Run(Sub()
-                   Dim screen = OpenScreen()
-                   Pick(screen, D)
+                   Dim screen = OpenOn(D)
                    screen.cboResource.SelectedIndex = 1
                    Ui.Answer(Of ColumnChangePopup)(
                        Sub(p)
@@ -157,8 +132,7 @@ Public Class ColumnTests
     Public Sub AClickInTheGridPicksTheColumnsResource()
         SaveMasterSchedule({Seed.Resource("Nurse Amy"), Seed.Resource("Room 2")}, {Seed.OpenDay(D, 8, 17, 1, 2)})
         Ui.Run(Sub()
-                   Dim screen = OpenScreen()
-                   Pick(screen, D)
+                   Dim screen = OpenOn(D)
                    Assert.Equal(1, screen.cboResource.SelectedValue)
                    Scheduler(screen).ClickCell(D.AddHours(9), 2)
                    Assert.Equal(2, screen.cboResource.SelectedValue)
@@ -171,8 +145,7 @@ Public Class ColumnTests
     Public Sub MaintainResourcesOpensAndClosesOnlyWithValidNames()
         SaveMasterSchedule({Seed.Resource("Nurse Amy"), Seed.Resource("Room 2")}, {Seed.OpenDay(D, 8, 17, 1, 2)})
         Ui.Run(Sub()
-                   Dim screen = OpenScreen()
-                   Pick(screen, D)
+                   Dim screen = OpenOn(D)
                    screen.PopupContainerEdit1.ShowPopup()
                    Assert.True(screen.PopupContainerControlResource.Visible)
                    screen.txtResourceName.Text = "Room 2"
@@ -196,8 +169,7 @@ Public Class ColumnTests
     Public Sub AddResourceSavesAndOffersTheNewOneToName()
         SaveMasterSchedule({Seed.Resource("Nurse Amy")}, {Seed.OpenDay(D, 8, 17, 1)})
         Ui.Run(Sub()
-                   Dim screen = OpenScreen()
-                   Pick(screen, D)
+                   Dim screen = OpenOn(D)
                    screen.TimeEditOpen.Text = "09:00 AM"
                    screen.PopupContainerEdit1.ShowPopup()
                    Ui.AnswerMessageBox(DialogResult.No)
@@ -221,8 +193,7 @@ Public Class ColumnTests
     Public Sub EditingAResourceSetsItsNameTypeLanguageAndStaffPerson()
         SaveMasterSchedule({Seed.Resource("Nurse Amy"), Seed.Resource("Room 2")}, {Seed.OpenDay(D, 8, 17, 1)})
         Ui.Run(Sub()
-                   Dim screen = OpenScreen()
-                   Pick(screen, D)
+                   Dim screen = OpenOn(D)
                    screen.PopupContainerEdit1.ShowPopup()
                    screen.cboResourceSelector.SelectedIndex = 1
                    screen.cboIntelligentType.Focus()
@@ -259,8 +230,7 @@ Public Class ColumnTests
         SaveMasterSchedule({Seed.Resource("Nurse Amy"), Seed.Resource("Room 2"), Seed.Resource("Room 3"), Seed.Resource("Spare")}, {Seed.OpenDay(D, 8, 17, 1)})
         SaveTemplates(Seed.Template("Morning", 8, 12))
         Ui.Run(Sub()
-                   Dim screen = OpenScreen()
-                   Pick(screen, D)
+                   Dim screen = OpenOn(D)
                    screen.cboResource.SelectedIndex = 1
                    AnswerJustForToday()
                    screen.btnAddColumn.PerformClick()
@@ -289,8 +259,7 @@ Public Class ColumnTests
     Public Sub ColumnsCanBeHiddenAndShownAgain()
         SaveMasterSchedule({Seed.Resource("Nurse Amy"), Seed.Resource("Room 2")}, {Seed.OpenDay(D, 8, 17, 1, 2)})
         Ui.Run(Sub()
-                   Dim screen = OpenScreen()
-                   Pick(screen, D)
+                   Dim screen = OpenOn(D)
                    Dim chooser = screen.ResourcesPopupCheckedListBoxControl1
                    chooser.ShowPopup()
                    Dim list = chooser.ResourcesCheckedListBoxControl

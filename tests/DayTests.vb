@@ -1,7 +1,5 @@
-Imports DevExpress.XtraScheduler
 Imports TALMEBEX.Services.SystemAdministration.BusinessObjects
 Imports TALMEBEX.SystemAdmin.Scheduler
-Imports TALMEBEX.SystemAdmin.Scheduler.Interface.BusinessEntities
 Imports Xunit
 
 ''' <summary>The screen's day jobs: opening it, the mode, picking days, their state, hours, clearing and copying.</summary>
@@ -12,19 +10,6 @@ Public Class DayTests
     ''' <summary>The 8th of next month: the days after it used here share its month in the date navigator.</summary>
     Private Shared ReadOnly D As Date = New Date(Today.Year, Today.Month, 8).AddMonths(1)
     Private ReadOnly _drawn As New Dictionary(Of Date, String)
-
-    Private Shared Function Scheduler(screen As COSTemplateForm) As SchedulerControl
-        Return Descendants(screen).OfType(Of SchedulerControl)().Single()
-    End Function
-
-    Private Shared Function Descendants(parent As Control) As IEnumerable(Of Control)
-        Return parent.Controls.Cast(Of Control)().SelectMany(Function(c) {c}.Concat(Descendants(c)))
-    End Function
-
-    ''' <summary>The captions of the resource columns the scheduler shows.</summary>
-    Private Shared Function Columns(screen As COSTemplateForm) As String()
-        Return Scheduler(screen).ViewInfo.Columns.Select(Function(c) c.Resource.Caption).ToArray()
-    End Function
 
     ''' <summary>Opens the screen and notes how the date navigator draws each day as it paints.</summary>
     Private Function OpenWatched() As COSTemplateForm
@@ -40,23 +25,11 @@ Public Class DayTests
         Return _drawn(day)
     End Function
 
-    Private Function Messages() As String()
-        Return Window.Messages.Items.Cast(Of String)().ToArray()
-    End Function
-
-    Private Shared Function Day(screen As COSTemplateForm, d As Date) As cMasterSchedule
-        Return screen._presenter.Data.cMasterScheduleList.SingleOrDefault(Function(m) m.MasterScheduleDtDate = d)
-    End Function
-
     Private Shared Function Shut(day As MasterSchedule, Optional reason As String = Nothing, Optional holiday As String = Nothing) As MasterSchedule
         day.ClosedReason = reason
         day.HolidayName = holiday
         Return day
     End Function
-
-    Private Shared Sub Pick(screen As COSTemplateForm, first As Date, Optional last As Date? = Nothing)
-        screen.DateNavigator1.SelectDays(first, If(last, first))
-    End Sub
 
     Private Shared Function WeekdayBox(screen As COSTemplateForm, d As Date) As CheckBox
         Return {screen.chkSundays, screen.chkMondays, screen.chkTuesdays, screen.chkWednesdays, screen.ChkThursdays, screen.chkFridays, screen.chkSaturdays}(d.DayOfWeek)
@@ -168,8 +141,7 @@ Public Class DayTests
     Public Sub ADayWithSlotsCannotBeClosed()
         SaveMasterSchedule({Seed.Resource("Nurse Amy")}, {Seed.OpenDay(D, 8, 17, 1)}, {Seed.Slot(D.AddHours(9), 30, 1)})
         Ui.Run(Sub()
-                   Dim screen = OpenScreen()
-                   Pick(screen, D)
+                   Dim screen = OpenOn(D)
                    screen.rdbClosed.PerformClick()
                    Assert.Contains(D.ToShortDateString() & " has appointment slots and cannot be closed. Delete its slots first.", Messages())
                    Assert.True(screen.rdbOpen.Checked)
@@ -182,8 +154,7 @@ Public Class DayTests
     Public Sub ClosedReasonAndHolidayNameAreAskedForAndKept()
         SaveMasterSchedule({Seed.Resource("Nurse Amy")}, {Seed.OpenDay(D, 8, 17, 1)})
         Ui.Run(Sub()
-                   Dim screen = OpenScreen()
-                   Pick(screen, D)
+                   Dim screen = OpenOn(D)
                    screen.rdbClosed.PerformClick()
                    Assert.Equal({"Enter a Closed Reason when the Closed radio button is selected."}, Messages())
                    screen.txtClosedReason.Text = "Staff training"
@@ -200,8 +171,7 @@ Public Class DayTests
     Public Sub ABlankClosedReasonLocksTheScreenUntilOneIsTyped()
         SaveMasterSchedule({Seed.Resource("Nurse Amy")}, {Seed.OpenDay(D, 8, 17, 1)})
         Ui.Run(Sub()
-                   Dim screen = OpenScreen()
-                   Pick(screen, D)
+                   Dim screen = OpenOn(D)
                    screen.rdbClosed.PerformClick()
                    screen.btnClear.Focus()
                    Assert.False(screen.DateNavigator1.Enabled)
@@ -219,8 +189,7 @@ Public Class DayTests
     Public Sub SaveAsksForTheHolidayNameFirst()
         SaveMasterSchedule({Seed.Resource("Nurse Amy")}, {Seed.OpenDay(D, 8, 17, 1)})
         Ui.Run(Sub()
-                   Dim screen = OpenScreen()
-                   Pick(screen, D)
+                   Dim screen = OpenOn(D)
                    screen.rdbHoliday.PerformClick()
                    Dim shown = Ui.AnswerMessageBox(DialogResult.OK)
                    ClickMenu("&File", "&Save")
@@ -233,8 +202,7 @@ Public Class DayTests
     Public Sub OpenAndCloseTimesMustLeaveTheSlotsInside()
         SaveMasterSchedule({Seed.Resource("Nurse Amy")}, {Seed.OpenDay(D, 8, 17, 1), Seed.OpenDay(D.AddDays(1), 8, 17, 1)}, {Seed.Slot(D.AddHours(9), 30, 1), Seed.Slot(D.AddHours(16), 30, 1)})
         Ui.Run(Sub()
-                   Dim screen = OpenScreen()
-                   Pick(screen, D)
+                   Dim screen = OpenOn(D)
                    screen.TimeEditOpen.Text = "11:00 AM"
                    Assert.Equal({"The open time 11:00 AM would leave appointment slots before it on " & D.ToShortDateString() & ". Move or delete those slots first."}, Messages())
                    Assert.Equal("08:00 AM", screen.TimeEditOpen.Text)
@@ -258,8 +226,7 @@ Public Class DayTests
     Public Sub NewHoursGoToEveryPickedDayWithoutSlotsInTheWay()
         SaveMasterSchedule({Seed.Resource("Nurse Amy")}, {Seed.OpenDay(D, 8, 17, 1), Seed.OpenDay(D.AddDays(1), 8, 17, 1)}, {Seed.Slot(D.AddHours(8), 30, 1)})
         Ui.Run(Sub()
-                   Dim screen = OpenScreen()
-                   Pick(screen, D)
+                   Dim screen = OpenOn(D)
                    Pick(screen, D, D.AddDays(2))
                    screen.TimeEditOpen.Text = "10:00 AM"
                    Assert.Equal({"The open time 10:00 AM would leave appointment slots before it on " & D.ToShortDateString() & ". Move or delete those slots first."}, Messages())
@@ -349,8 +316,7 @@ Public Class DayTests
     Public Sub CopyFillsTheChosenWeekdaysBetweenTwoDates()
         SaveMasterSchedule({Seed.Resource("Nurse Amy")}, {Seed.OpenDay(D, 8, 17, 1)})
         Ui.Run(Sub()
-                   Dim screen = OpenScreen()
-                   Pick(screen, D)
+                   Dim screen = OpenOn(D)
                    screen.rdoCopyStarttoEnd.PerformClick()
                    Assert.Equal(D.AddDays(1), screen.DateEditCopyStart.DateTime)
                    screen.DateEditCopyEnd.Text = D.AddDays(7).ToShortDateString()
@@ -367,8 +333,7 @@ Public Class DayTests
     Public Sub CopyChecksTheWeekdaysAndTheRange()
         SaveMasterSchedule({Seed.Resource("Nurse Amy")}, {Seed.OpenDay(D, 8, 17, 1)})
         Ui.Run(Sub()
-                   Dim screen = OpenScreen()
-                   Pick(screen, D)
+                   Dim screen = OpenOn(D)
                    screen.btnCopy.PerformClick()
                    Assert.Equal({"Choose at least one day of the week to copy to.", "The number of weeks to copy must be a whole number."}, Messages())
                    screen.chkMondays.Checked = True

@@ -1,8 +1,6 @@
-Imports DevExpress.XtraScheduler
 Imports TALMEBEX.Infrastructure.Interface
 Imports TALMEBEX.SecurityController.Interface.Services
 Imports TALMEBEX.SystemAdmin.Scheduler
-Imports TALMEBEX.SystemAdmin.Scheduler.Interface.BusinessEntities
 Imports Xunit
 
 ''' <summary>Loading a clinic, switching clinic, saving from the shell, the change check and closing.</summary>
@@ -14,17 +12,13 @@ Public Class SaveTests
     Private Shared ReadOnly DayC As Date = DayA.AddDays(2)
     Private Shared ReadOnly OtherStaff As Guid = Guid.Parse("e99f8c00-50fe-4bda-a9a1-4210ed203502")
 
-    Private Shared Function Day(screen As COSTemplateForm, d As Date) As cMasterSchedule
-        Return screen._presenter.Data.cMasterScheduleList.SingleOrDefault(Function(m) m.MasterScheduleDtDate = d)
-    End Function
-
     Private Function StoredDays(clinic As Guid) As Date()
         Return Proxy.GetSchedulerMasterScheduleByClinicID(clinic).MasterScheduleList.Select(Function(m) m.MasterScheduleDt.Value).OrderBy(Function(d) d).ToArray()
     End Function
 
     ''' <summary>Picks the day and marks it open: a new day record.</summary>
     Private Shared Sub OpenADay(screen As COSTemplateForm, d As Date)
-        screen.DateNavigator1.SelectDays(d, d)
+        Pick(screen, d)
         screen.rdbOpen.PerformClick()
     End Sub
 
@@ -82,12 +76,11 @@ Public Class SaveTests
     Public Sub SwitchingClinicShowsItsScheduleAndKeepsEachClinicApart()
         SaveMasterSchedule({Seed.Resource("Room 1")}, {Seed.OpenDay(DayA, 8, 17, 1)})
         Ui.Run(Sub()
-                   Dim screen = OpenScreen()
-                   screen.DateNavigator1.SelectDays(DayA, DayA)
+                   Dim screen = OpenOn(DayA)
                    screen.cboLAClinic.SelectedValue = Seed.SecondClinic
                    Assert.Equal(Seed.SecondClinic, screen._presenter.SelectedClinicId)
                    Assert.Empty(screen._presenter.Data.cMasterScheduleList)
-                   Assert.Equal(TimeSpan.FromMinutes(20), CType(screen.Controls.Find("SchedulerControl", True).Single(), SchedulerControl).DayView.TimeScale)
+                   Assert.Equal(TimeSpan.FromMinutes(20), Scheduler(screen).DayView.TimeScale)
                    OpenADay(screen, DayB)
                    ClickMenu("&File", "&Save")
                    screen.cboLAClinic.SelectedValue = Seed.HomeClinic
@@ -130,12 +123,11 @@ Public Class SaveTests
         SaveMasterSchedule({Seed.Resource("Room 1")}, {Seed.OpenDay(DayA, 8, 17, 1), Seed.OpenDay(DayC, 9, 16, 1)}, {Seed.Slot(DayA.AddHours(9), 30, 1)})
         SaveTemplates(Seed.Template("Morning", 8, 12, 1))
         Ui.Run(Sub()
-                   Dim screen = OpenScreen()
-                   screen.DateNavigator1.SelectDays(DayA, DayA)
+                   Dim screen = OpenOn(DayA)
                    Ui.AnswerMessageBox(DialogResult.OK)
                    screen.btnClear.PerformClick()
                    OpenADay(screen, DayB)
-                   screen.DateNavigator1.SelectDays(DayC, DayC)
+                   Pick(screen, DayC)
                    screen.rdbClosed.PerformClick()
                    screen.txtClosedReason.Text = "Staff training"
                    screen.cboMode.SelectedValue = "TMPL"
@@ -172,7 +164,7 @@ Public Class SaveTests
                    other.MasterScheduleUpdateHistoryList(0).ModifyStfpID = OtherStaff
                    other.MasterScheduleList = {Seed.OpenDay(DayC, 8, 17)}
                    Proxy.SaveMasterScheduleByClinicID(Seed.HomeClinic, other)
-                   screen.DateNavigator1.SelectDays(DayA, DayA)
+                   Pick(screen, DayA)
                    screen.rdbClosed.PerformClick()
                    screen.txtClosedReason.Text = "Flood"
                    Dim refused = Ui.AnswerMessageBox(DialogResult.OK)

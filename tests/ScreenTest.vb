@@ -1,5 +1,6 @@
 Imports TALMEBEX.Services.SystemAdministration.BusinessObjects
 Imports TALMEBEX.SystemAdmin.Scheduler
+Imports TALMEBEX.SystemAdmin.Scheduler.Interface.BusinessEntities
 Imports TALMEBEX.SystemAdminSchedulerProxyService
 
 ''' <summary>Opens the Master Schedule/Template screen from the shell's menu, as a user does.</summary>
@@ -15,6 +16,37 @@ Public MustInherit Class ScreenTest
     Protected Function OpenScreen() As COSTemplateForm
         ClickMenu("&Scheduler", "&Master Schedule/Template")
         Return Window.MainWorkspace.Controls.OfType(Of COSTemplateForm)().Single()
+    End Function
+
+    ''' <summary>Opens the screen and picks the day in its date navigator.</summary>
+    Protected Function OpenOn(d As Date) As COSTemplateForm
+        Dim screen = OpenScreen()
+        Pick(screen, d)
+        Return screen
+    End Function
+
+    ''' <summary>Picks the days from first to last, or the first alone, in the date navigator.</summary>
+    Protected Shared Sub Pick(screen As COSTemplateForm, first As Date, Optional last As Date? = Nothing)
+        screen.DateNavigator1.SelectDays(first, If(last, first))
+    End Sub
+
+    Protected Shared Function Scheduler(screen As COSTemplateForm) As DevExpress.XtraScheduler.SchedulerControl
+        Return screen.Controls.Find("SchedulerControl", True).OfType(Of DevExpress.XtraScheduler.SchedulerControl)().Single()
+    End Function
+
+    ''' <summary>The captions of the resource columns the scheduler shows.</summary>
+    Protected Shared Function Columns(screen As COSTemplateForm) As String()
+        Return Scheduler(screen).ViewInfo.Columns.Select(Function(c) c.Resource.Caption).ToArray()
+    End Function
+
+    ''' <summary>The messages the shell shows.</summary>
+    Protected Function Messages() As String()
+        Return Window.Messages.Items.Cast(Of String)().ToArray()
+    End Function
+
+    ''' <summary>The day's record in the screen's master schedule, or Nothing.</summary>
+    Protected Shared Function Day(screen As COSTemplateForm, d As Date) As cMasterSchedule
+        Return screen._presenter.Data.cMasterScheduleList.SingleOrDefault(Function(m) m.MasterScheduleDtDate = d)
     End Function
 
     ''' <summary>Stores rows for the home clinic in the scheduler service, as an earlier session saved them.</summary>

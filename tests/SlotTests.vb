@@ -12,14 +12,6 @@ Public Class SlotTests
 
     Private Shared ReadOnly D As Date = Date.Today.AddDays(1)
 
-    Private Shared Function Scheduler(screen As COSTemplateForm) As SchedulerControl
-        Return screen.Controls.Find("SchedulerControl", True).OfType(Of SchedulerControl)().Single()
-    End Function
-
-    Private Function Messages() As String()
-        Return Window.Messages.Items.Cast(Of String)().ToArray()
-    End Function
-
     Private Shared Function Slots(screen As COSTemplateForm) As List(Of cAppointment)
         Return screen._presenter.Data.cAppointmentList
     End Function
@@ -48,12 +40,6 @@ Public Class SlotTests
     Private Shared Function WithStatus(slot As StoredSlot, status As String) As StoredSlot
         slot.AppointmentStatusCd = status
         Return slot
-    End Function
-
-    Private Function OpenOn(d As Date) As COSTemplateForm
-        Dim screen = OpenScreen()
-        screen.DateNavigator1.SelectDays(d, d)
-        Return screen
     End Function
 
     <Fact>

@@ -1,4 +1,3 @@
-Imports DevExpress.XtraScheduler
 Imports TALMEBEX.SystemAdmin.Scheduler
 Imports TALMEBEX.SystemAdmin.Scheduler.Interface.BusinessEntities
 Imports Xunit
@@ -9,22 +8,9 @@ Public Class TemplateTests
 
     Private Shared ReadOnly Day1 As Date = Date.Today.AddDays(1)
 
-    Private Shared Function Scheduler(screen As COSTemplateForm) As SchedulerControl
-        Return screen.Controls.Find("SchedulerControl", True).OfType(Of SchedulerControl)().Single()
-    End Function
-
-    ''' <summary>The captions of the resource columns the scheduler shows.</summary>
-    Private Shared Function Columns(screen As COSTemplateForm) As String()
-        Return Scheduler(screen).ViewInfo.Columns.Select(Function(c) c.Resource.Caption).ToArray()
-    End Function
-
     ''' <summary>The start times of the slots the scheduler shows.</summary>
     Private Shared Function Slots(screen As COSTemplateForm) As Date()
         Return Scheduler(screen).ViewInfo.Appointments.Select(Function(a) a.Appointment.Start).ToArray()
-    End Function
-
-    Private Function Messages() As String()
-        Return Window.Messages.Items.Cast(Of String)().ToArray()
     End Function
 
     Private Shared Function Templates(screen As COSTemplateForm) As List(Of cTemplateSchedule)
@@ -81,13 +67,12 @@ Public Class TemplateTests
         SaveMasterSchedule({Seed.Resource("Nurse Amy")}, {Seed.OpenDay(Day1, 8, 17, 1)},
                            {Seed.Slot(Day1.AddHours(9), 30, 1), Seed.Slot(Day1.AddHours(10), 30, 1, booked:=True)})
         Ui.Run(Sub()
-                   Dim screen = OpenScreen()
-                   screen.DateNavigator1.SelectDays(Day1, Day1)
+                   Dim screen = OpenOn(Day1)
                    AnswerName("Clinic day")
                    screen.btnSaveAsTemplate.PerformClick()
                    Assert.Equal("Clinic day", screen.cboTemplate.Text)
                    Assert.True(screen.grpTemplate.Enabled)
-                   screen.DateNavigator1.SelectDays(Day1.AddDays(1), Day1.AddDays(1))
+                   Pick(screen, Day1.AddDays(1))
                    AnswerName("Day off")
                    screen.btnSaveAsTemplate.PerformClick()
                    SaveAndReload(screen)
@@ -125,14 +110,14 @@ Public Class TemplateTests
                            {Seed.Slot(Day1.AddHours(11), 30, 2), Seed.Slot(day2.AddHours(11), 30, 2, booked:=True)})
         Ui.Run(Sub()
                    Dim screen = OpenOnTemplates(templateMode:=False)
-                   screen.DateNavigator1.SelectDays(Day1, day3)
+                   Pick(screen, Day1, day3)
                    screen.btnTemplateApply.PerformClick()
                    Assert.Equal({day2.ToShortDateString() & " was skipped because it has booked appointments."}, Messages())
                    Assert.Equal("08:00 AM", screen.TimeEditOpen.Text)
                    Assert.Equal({"Nurse Amy"}, Columns(screen))
                    Assert.Equal({Day1.AddHours(9)}, Slots(screen))
                    screen.cboTemplate.SelectedIndex = 1
-                   screen.DateNavigator1.SelectDays(day4, day4)
+                   Pick(screen, day4)
                    screen.btnTemplateApply.PerformClick()
                    Assert.Equal("01:00 PM", screen.TimeEditOpen.Text)
                    Assert.Equal({"Room 2"}, Columns(screen))
