@@ -43,7 +43,7 @@ Namespace DevExpress.XtraEditors
                 Return _value
             End Get
             Set(value As Object)
-                ChangeValue(ConvertValue(value))
+                ChangeValue(value)
             End Set
         End Property
 
@@ -62,13 +62,6 @@ Namespace DevExpress.XtraEditors
 
         Protected Overridable Function CreateProperties() As RepositoryItemTextEdit
             Return New RepositoryItemTextEdit
-        End Function
-
-        ''' <summary>
-        ''' Turns a value given to EditValue into the value the editor keeps.
-        ''' </summary>
-        Protected Overridable Function ConvertValue(value As Object) As Object
-            Return value
         End Function
 
         ''' <summary>

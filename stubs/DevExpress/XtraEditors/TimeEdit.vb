@@ -38,12 +38,6 @@ Namespace DevExpress.XtraEditors
             End Get
         End Property
 
-        Protected Overrides Function ConvertValue(value As Object) As Object
-            Dim parsed As Object = Nothing
-            If TypeOf value Is String AndAlso TryParse(CStr(value), parsed) Then Return parsed
-            Return value
-        End Function
-
         Protected Overrides Function TryParse(text As String, ByRef value As Object) As Boolean
             Dim d As Date
             If text.Trim() = "" Then
