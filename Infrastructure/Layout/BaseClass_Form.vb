@@ -38,9 +38,10 @@ Namespace Layout
 
         Private Sub LockChildren(parent As System.Windows.Forms.Control)
             For Each c As System.Windows.Forms.Control In parent.Controls
-                If IsLocked(c) Is Nothing Then
+                Dim locked As Boolean? = IsLocked(c)
+                If locked Is Nothing Then
                     LockChildren(c)
-                ElseIf Not IsLocked(c) Then
+                ElseIf Not locked.Value Then
                     SetLocked(c, True)
                     _madeReadOnly.Add(c)
                 End If
