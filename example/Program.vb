@@ -15,7 +15,6 @@ Public Module Program
         ' The module compares dates with their en-US text.
         Thread.CurrentThread.CurrentCulture = CultureInfo.GetCultureInfo("en-US")
         Dim root As New WorkItem()
-        ' Services: the translator service and the stand-in services are registered here in root.Services.
         Dim translator As New Infrastructure.Library.EntityTranslatorService()
         translator.RegisterEntityTranslator(New WICAppointmentDetails.EntityTranslators.WICAppointmentDetailsDataSetTranslator())
         root.Services.Add(Of Infrastructure.Interface.Services.IEntityTranslatorService)(translator)
