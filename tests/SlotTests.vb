@@ -123,6 +123,28 @@ Public Class SlotTests
     End Sub
 
     <Fact>
+    Public Sub ACheckThatFailsOnOkKeepsTheDialogOpen()
+        SaveMasterSchedule({Seed.Resource("Room 5")}, {Seed.OpenDay(D, 8, 17, 1)})
+        Ui.Run(Sub()
+                   Dim screen = OpenOn(D)
+                   Ui.Answer(Of OpenAppointmentSlot)(
+                       Sub(f)
+                           f.LookUpEditWICApptTypeCd.EditValue = "CERT"
+                           Part(Of TextEdit)(f, "txtSubject").Text = ""
+                           Press(f, "SimpleButtonOK")
+                       End Sub)
+                   Ui.Answer(Of OpenAppointmentSlot)(
+                       Sub(f)
+                           Assert.Equal({"Subject is required."}, Messages())
+                           Part(Of TextEdit)(f, "txtSubject").Text = "Kept"
+                           Press(f, "SimpleButtonOK")
+                       End Sub)
+                   Scheduler(screen).ClickCell(D.AddHours(9), 1, twice:=True)
+                   Assert.Equal("Kept", Slots(screen).Single().Subject)
+               End Sub)
+    End Sub
+
+    <Fact>
     Public Sub TheSlotTypeDecidesItsWicTypeOverbooksAndSubject()
         SaveMasterSchedule({Seed.Resource("Nurse Amy", "RCRT"), Seed.Resource("Room 2")}, {Seed.OpenDay(D, 8, 17, 1, 2)})
         Ui.Run(Sub()
