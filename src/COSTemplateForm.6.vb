@@ -469,7 +469,7 @@ Partial Public Class COSTemplateForm
 
     Private Sub cboStaffPerson_SelectedValueChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cboStaffPerson.SelectedValueChanged
 
-        If _starting = False AndAlso _changingDates = False AndAlso _bsStaffPerson.Count <> 0 Then
+        If _starting = False AndAlso _changingDates = False AndAlso _bsStaffPerson.Count <> 0 AndAlso cboStaffPerson.SelectedIndex <> -1 Then
 
             ' Names longer than 50 characters, the most the name box holds, are cut to their first 50.
             If cboStaffPerson.Text.Length > 50 Then

@@ -226,6 +226,42 @@ Public Class ColumnTests
     End Sub
 
     <Fact>
+    Public Sub OnADayWithNoRecordANewResourceStaysCurrent()
+        Ui.Run(Sub()
+                   Dim screen = OpenScreen()
+                   screen.PopupContainerEdit1.ShowPopup()
+                   Ui.AnswerMessageBox(DialogResult.Yes)
+                   screen.btnAddResource.PerformClick()
+                   screen.txtResourceName.Text = "Room A"
+                   screen.cboResourceSelector.Focus()
+                   Ui.AnswerMessageBox(DialogResult.Yes)
+                   screen.btnAddResource.PerformClick()
+                   Assert.Equal("<Available Resource>", screen.txtResourceName.Text)
+                   screen.txtResourceName.Text = "Second"
+                   screen.cboStaffPerson.Focus()
+                   screen.cboStaffPerson.SelectedIndex = 2
+                   Assert.Equal({"Room A", "Ben Okafor"}, screen._presenter.Data.cScheduleResourceList.Select(Function(r) r.DisplayText))
+               End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub MovingToAResourceWithNoStaffPersonKeepsBothNames()
+        Dim ben = Seed.Resource("Ben Okafor")
+        ben.StfP_ID = Guid.Parse("e99f8c00-50fe-4bda-a9a1-4210ed203502")
+        SaveMasterSchedule({ben, Seed.Resource("Room A")}, {Seed.OpenDay(D, 8, 17, 1)})
+        Ui.Run(Sub()
+                   Dim screen = OpenOn(D)
+                   screen.PopupContainerEdit1.ShowPopup()
+                   screen.cboResourceSelector.Focus()
+                   screen.cboResourceSelector.SelectedIndex = 1
+                   Assert.Equal("Room A", screen.txtResourceName.Text)
+                   screen.cboResourceSelector.SelectedIndex = 0
+                   Assert.Equal({"Ben Okafor", "Room A"}, screen._presenter.Data.cScheduleResourceList.Select(Function(r) r.DisplayText))
+                   Assert.Empty(Messages())
+               End Sub)
+    End Sub
+
+    <Fact>
     Public Sub AResourceInUseCannotBeDeleted()
         SaveMasterSchedule({Seed.Resource("Nurse Amy"), Seed.Resource("Room 2"), Seed.Resource("Room 3"), Seed.Resource("Spare")}, {Seed.OpenDay(D, 8, 17, 1)})
         SaveTemplates(Seed.Template("Morning", 8, 12))

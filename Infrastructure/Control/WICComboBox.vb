@@ -16,6 +16,21 @@ Namespace Control
         Public Property MyActiveList As IList
         Public Property [ReadOnly] As Boolean
         Public Property Type As AcceptedType
+
+        Private Shared ReadOnly SelectedIndexChangedKey As Object = GetType(ComboBox).GetField("SelectedIndexChangedEvent", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Static)?.GetValue(Nothing)
+
+        ''' <summary>
+        ''' Mono workaround: on .NET a bound combo whose FormattingEnabled is set leaves its list's
+        ''' position where it is when its selection is cleared, while Mono's ListControl moves the
+        ''' list back to its first item. Then only the SelectedIndexChanged event is raised here.
+        ''' </summary>
+        Protected Overrides Sub OnSelectedIndexChanged(e As EventArgs)
+            If FormattingEnabled AndAlso SelectedIndex = -1 AndAlso DataManager IsNot Nothing AndAlso SelectedIndexChangedKey IsNot Nothing Then
+                CType(Events(SelectedIndexChangedKey), EventHandler)?.Invoke(Me, e)
+            Else
+                MyBase.OnSelectedIndexChanged(e)
+            End If
+        End Sub
     End Class
 
     ''' <summary>
