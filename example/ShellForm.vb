@@ -15,6 +15,9 @@ Public Class ShellForm
     <EventPublication("CloseYourView", PublicationScope.Global)>
     Public Event CloseYourView As EventHandler(Of EventArgs(Of Boolean))
 
+    <EventPublication("Close", PublicationScope.Global)>
+    Public Event CloseView As EventHandler(Of EventArgs(Of Boolean))
+
     <ServiceDependency()>
     Public Property RootWorkItem As WorkItem
 
@@ -23,6 +26,7 @@ Public Class ShellForm
         ClientSize = New Size(1024, 720)
         MainMenu.Items.Add(New ToolStripMenuItem("&File", Nothing,
             New ToolStripMenuItem("&Save", Nothing, Sub() RootWorkItem.Commands("Save").Execute()) With {.ShortcutKeys = Keys.Control Or Keys.S},
+            New ToolStripMenuItem("&Close", Nothing, Sub() RaiseEvent CloseView(Me, New EventArgs(Of Boolean)(True))),
             New ToolStripMenuItem("E&xit", Nothing, Sub() Close())))
         MainMenu.Items.Add(New ToolStripMenuItem("&Scheduler", Nothing,
             New ToolStripMenuItem("&Master Schedule/Template", Nothing, Sub() RootWorkItem.Commands("ShowSystemAdminSchedulerMasterSchedule").Execute())))

@@ -232,6 +232,26 @@ Public Class SaveTests
     End Sub
 
     <Fact>
+    Public Sub FileCloseAsksToSaveAndClosesTheScreenAlone()
+        Ui.Run(Sub()
+                   Dim screen = OpenScreen()
+                   Assert.Equal(FormBorderStyle.None, screen.FormBorderStyle)
+                   OpenADay(screen, DayA)
+                   Dim cancelled = Ui.AnswerMessageBox(DialogResult.Cancel)
+                   ClickMenu("&File", "&Close")
+                   Assert.Equal("Do you want to save your changes before closing?", cancelled.Text)
+                   Assert.Contains(screen, Window.MainWorkspace.Controls.Cast(Of Control)())
+                   Ui.AnswerMessageBox(DialogResult.No)
+                   ClickMenu("&File", "&Close")
+                   Assert.Empty(Window.MainWorkspace.Controls)
+                   Assert.True(Window.Visible)
+                   ClickMenu("&File", "E&xit")
+                   Assert.True(Window.IsDisposed)
+                   Assert.Empty(StoredDays(Seed.HomeClinic))
+               End Sub)
+    End Sub
+
+    <Fact>
     Public Sub ClosingTheShellWithoutSavingDropsTheChanges()
         Ui.Run(Sub()
                    OpenADay(OpenScreen(), DayA)

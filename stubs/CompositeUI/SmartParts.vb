@@ -12,13 +12,14 @@ Namespace Microsoft.Practices.CompositeUI.SmartParts
         Sub Close(smartPart As Object)
     End Interface
 
-    ''' <summary>Shows one view at a time, filling the workspace; a non-top-level Form is shown as a child control.</summary>
+    ''' <summary>Shows one view at a time, filling the workspace; a non-top-level Form is shown as a child control, without a frame of its own.</summary>
     Public Class DeckWorkspace
         Inherits Panel
         Implements IWorkspace
 
         Public Overloads Sub Show(smartPart As Object) Implements IWorkspace.Show
             Dim view = CType(smartPart, Control)
+            If TypeOf view Is Form Then CType(view, Form).FormBorderStyle = FormBorderStyle.None
             view.Dock = DockStyle.Fill
             Controls.Add(view)
             view.BringToFront()
