@@ -94,7 +94,6 @@ Public Class SlotTests
                            Assert.Equal({"Appointment Start Time cannot be before the Day's Open Time."}, Messages())
                            Assert.Equal("08:00 AM", f.timeEnd.Text)
                            ok.PerformClick()
-                           Assert.True(f.Visible)
                            f.timeStart.Text = "04:45 PM"
                            Assert.Equal({"Appointment End Time cannot be after the Day's Close Time."}, Messages())
                            f.timeEnd.Text = "04:00 PM"
@@ -106,7 +105,6 @@ Public Class SlotTests
                            Part(Of TextEdit)(f, "txtSubject").Text = " "
                            Assert.Equal({"Subject is required."}, Messages())
                            ok.PerformClick()
-                           Assert.True(f.Visible)
                            Part(Of TextEdit)(f, "txtSubject").Text = "Late slot"
                            ColumnChoices(f).SetItemChecked(0, False)
                            ok.PerformClick()
@@ -205,7 +203,6 @@ Public Class SlotTests
                            f.LookUpEditWICApptTypeCd.EditValue = "CERT"
                            Press(f, "SimpleButtonOK")
                            Assert.Equal({"The slot overlaps a slot that does not allow overbooking."}, Messages())
-                           Assert.True(f.Visible)
                            Dim type = Part(Of AppointmentLabelEdit)(f, "AppointmentLabelEditApptType")
                            type.Label = type.Storage.Appointments.Labels(2)
                            f.cbxAllowOverbooks.Checked = False

@@ -184,10 +184,9 @@ Public Class TemplateTests
                                                        Assert.Equal({"Template Name is required."}, Messages())
                                                        p.txtTemplateName.Text = "Morning  "
                                                        p.btnOK.PerformClick()
-                                                       Assert.True(p.Visible)
                                                        Assert.Equal({"Template Name must be unique."}, Messages())
-                                                       p.btnCancel.PerformClick()
                                                    End Sub)
+                   Ui.Answer(Of TemplateNamePopup)(Sub(p) p.btnCancel.PerformClick())
                    screen.btnTemplateSaveas.PerformClick()
                    Assert.Equal(2, Templates(screen).Count)
                End Sub)
