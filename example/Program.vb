@@ -12,7 +12,7 @@ Public Module Program
 
     ''' <summary>Sets up the shell as Main does and shows its main window; tests start the program here.</summary>
     Public Function Start() As ShellForm
-        ' The module compares dates with their en-US text.
+        ' The module reads some dates from en-US text, such as "6/6/2079 11:59:59".
         Thread.CurrentThread.CurrentCulture = CultureInfo.GetCultureInfo("en-US")
         Dim root As New WorkItem()
         Dim translator As New Infrastructure.Library.EntityTranslatorService()

@@ -101,6 +101,7 @@ Partial Public Class COSTemplateForm
                     txtClosedReason.Focus()
                 ElseIf rdbHoliday.Checked Then
                     If templateSchedule.cTemplateAppointmentList.Count = 0 Then
+                        DeleteTemplateColumnsAndAppointments(templateSchedule)
                         templateSchedule.HolidayName = ""
                         templateSchedule.ClosedReason = Nothing
                     Else
@@ -220,8 +221,9 @@ Partial Public Class COSTemplateForm
     ByVal br As Brush, _
     ByVal r As Rectangle, _
     ByVal roundRadius As Integer)
-        Dim updr As New Region(Me.CreateRoundedRectPath(r, roundRadius))
-        gr.FillRegion(br, updr)
+        Using path As GraphicsPath = Me.CreateRoundedRectPath(r, roundRadius), updr As New Region(path)
+            gr.FillRegion(br, updr)
+        End Using
     End Sub
 
     ''' <summary>

@@ -61,6 +61,10 @@ Partial Public Class COSTemplateForm
     Private _colorRestart As Integer = 5
 
     Private skipUniqueResourceNameValidate As Boolean = False
+    ''' <summary>
+    ''' The date navigator's font for open days, made once and shared by every cell paint.
+    ''' </summary>
+    Private _openDayFont As Font
 #End Region
 
     Public Sub New()
@@ -318,7 +322,8 @@ Partial Public Class COSTemplateForm
 
         End With
 
-        'add custom fields
+        'add custom fields, cleared first because this method runs more than once
+        SchedulerStorage1.Appointments.CustomFieldMappings.Clear()
         SchedulerStorage1.Appointments.CustomFieldMappings.Add(New AppointmentCustomFieldMapping("WICAppointmentTypeCd", "WICAppointmentTypeCd"))
         ' The first name is the key used to read the field from an appointment; the second is the
         ' property on the bound item.
@@ -542,7 +547,8 @@ Partial Public Class COSTemplateForm
             ' Days IsOpenOn reports as open are drawn bold black; other future days are red.
             If IsOpenOn(e.Date) Then
                 e.Style.ForeColor = Color.Black
-                e.Style.Font = New Font(e.Style.Font.FontFamily, e.Style.Font.Size, FontStyle.Bold)
+                If _openDayFont Is Nothing Then _openDayFont = New Font(e.Style.Font.FontFamily, e.Style.Font.Size, FontStyle.Bold)
+                e.Style.Font = _openDayFont
             Else
                 e.Style.ForeColor = Color.Red
             End If

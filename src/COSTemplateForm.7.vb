@@ -76,7 +76,7 @@ Partial Public Class COSTemplateForm
         Me.hpHelp.SetShowHelp(Me, False)
 
         ' Automatic reload stays off while names are edited in the popup. The Closed handler turns
-        ' it back on after pushing the edit and refreshing.
+        ' it back on first, whatever else it does.
         Me.SchedulerStorage1.Resources.AutoReload = False
 
         _maintainResourcesOpened = True
@@ -103,6 +103,8 @@ Partial Public Class COSTemplateForm
 
     Private Sub PopupContainerEdit1_Closed(sender As Object, e As DevExpress.XtraEditors.Controls.ClosedEventArgs) Handles PopupContainerEdit1.Closed
 
+        Me.SchedulerStorage1.Resources.AutoReload = True
+
         If Not _bsResource Is Nothing AndAlso _bsResource.Count <> 0 Then
 
             Try
@@ -116,8 +118,6 @@ Partial Public Class COSTemplateForm
                 Me.txtResourceName.DataBindings(0).WriteValue()
 
                 Me.SchedulerStorage1.RefreshData()
-
-                Me.SchedulerStorage1.Resources.AutoReload = True
 
                 Cursor.Current = Cursors.Default
 

@@ -68,7 +68,7 @@ Public Class ColumnChangePopup
         Dim blnHasErr As Boolean = False
         If rdoChangeOnAllDatesFrom.Checked Then
             'Change On All Dates From
-            If DateEditFrom.DateTime.ToString = "1/1/0001 12:00:00 AM" Then
+            If DateEditFrom.DateTime = DateTime.MinValue Then
                 ' Each check runs only if no earlier one failed, so only the first problem found
                 ' is reported.
                 Dim eError As TALMEBEX.ErrorMessageController.Interface.BusinessEntities.cErrorMessage = msg.ErrService.GetErrorMessage(9001)
@@ -77,7 +77,7 @@ Public Class ColumnChangePopup
                 blnHasErr = True
             End If
             'Change On All Dates To
-            If Not blnHasErr And DateEditTo.DateTime.ToString = "1/1/0001 12:00:00 AM" Then
+            If Not blnHasErr And DateEditTo.DateTime = DateTime.MinValue Then
                 Dim eError As TALMEBEX.ErrorMessageController.Interface.BusinessEntities.cErrorMessage = msg.ErrService.GetErrorMessage(9001)
                 eError.PublicErrorDc = String.Format(eError.PublicErrorDc, "Change on All Dates To")
                 eacErrors.Add(eError)

@@ -372,8 +372,6 @@ Public Class MasterSchedulePresenter
                     Next
 
                     Dim MScheduleEntity As Services.SystemAdministration.BusinessObjects.MasterScheduleDataSetEntity = _translator.Translate(Of Services.SystemAdministration.BusinessObjects.MasterScheduleDataSetEntity)(_masterScheduleEntity)
-                    _masterScheduleEntity.Dispose()
-                    _masterScheduleEntity = Nothing
 
                     If (MScheduleEntity.MasterScheduleUpdateHistoryList.GetLength(0) > 0) Then
                         MScheduleEntity.MasterScheduleUpdateHistoryList(0).ModifyDt = originalDateTime
@@ -381,6 +379,9 @@ Public Class MasterSchedulePresenter
 
                     ' Save The MasterSchedule
                     Dim savedMasterScheduleEntity As Services.SystemAdministration.BusinessObjects.MasterScheduleDataSetEntity = _systemAdminSchedulerProxyService.SaveMasterScheduleByClinicID(_selectedClinicId, MScheduleEntity)
+                    ' Released only once the service has the changes, so a failed call keeps them.
+                    _masterScheduleEntity.Dispose()
+                    _masterScheduleEntity = Nothing
                     _masterScheduleEntity = _translator.Translate(Of cMasterScheduleDataSetEntity)(savedMasterScheduleEntity)
 
 
@@ -420,6 +421,8 @@ Public Class MasterSchedulePresenter
 
         Catch ex As Exception
             success = False
+            ' A save that failed keeps every row, as the view still shows them.
+            If _masterScheduleEntity IsNot Nothing Then _masterScheduleEntity.RestoreUnchanged()
             ' The bare Throw rethrows the original exception with its stack. The Finally block
             ' still runs before it leaves this method.
             Throw ' Send to global exception handling.

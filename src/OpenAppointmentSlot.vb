@@ -280,15 +280,17 @@ Public Class OpenAppointmentSlot
                 Dim dayOpen As Boolean = True
                 Dim ResourceName As String = String.Empty
                 ' Stops at the first resource that is closed on the chosen day, and its caption
-                ' goes into the error.
-                For Each ResourceId As Integer In Me.AppointmentResourcesEdit1.ResourceIds
-                    Dim res As DevExpress.XtraScheduler.Resource = _parent.GetResource(ResourceId)
-                    If Not _parentPresenter.IsResourceOpenOnDay(res, dtStart.DateTime.Date) Then 'Checking if the location is open.
-                        dayOpen = False
-                        ResourceName = res.Caption
-                        Exit For
-                    End If
-                Next
+                ' goes into the error. A single EmptyResource entry means no resource is selected.
+                If Not (AppointmentResourcesEdit1.ResourceIds.Count = 1 And AppointmentResourcesEdit1.ResourceIds(0).GetType.Name = "EmptyResource") Then
+                    For Each ResourceId As Integer In Me.AppointmentResourcesEdit1.ResourceIds
+                        Dim res As DevExpress.XtraScheduler.Resource = _parent.GetResource(ResourceId)
+                        If Not _parentPresenter.IsResourceOpenOnDay(res, dtStart.DateTime.Date) Then 'Checking if the location is open.
+                            dayOpen = False
+                            ResourceName = res.Caption
+                            Exit For
+                        End If
+                    Next
+                End If
                 If dayOpen Then
                     ' The controller's date changes only when every selected resource is open.
                     ' Otherwise the UpdateIntervalControls call below puts the controller's date
@@ -395,8 +397,7 @@ Public Class OpenAppointmentSlot
     End Function
     Private Sub timeStart_EditValueChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles timeStart.EditValueChanged
         If Not IsUpdateSuspended Then
-            ' Only the start time is written to the controller; the end time is read from its
-            ' editor when OK is clicked.
+            ' The controller keeps the duration, so the end follows the new start.
             controller.StartTime = timeStart.Time.TimeOfDay
             UpdateIntervalControls()
             IsIntervalValid()
@@ -406,7 +407,8 @@ Public Class OpenAppointmentSlot
     End Sub
     Private Sub timeEnd_EditValueChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles timeEnd.EditValueChanged
         If Not IsUpdateSuspended Then
-            IsIntervalValid()
+            ' A valid end goes to the controller, so later refreshes of the editors keep it.
+            If IsIntervalValid() Then controller.End = controller.StartDate + timeEnd.Time.TimeOfDay
             SetApptDurationText()
         End If
     End Sub

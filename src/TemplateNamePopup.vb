@@ -41,7 +41,7 @@ Public Class TemplateNamePopup
         ' Add any initialization after the InitializeComponent() call.
     End Sub
 
-    Private Function ValidateInput() As Boolean
+    Private Function ValidateInput(Optional ByVal refocus As Boolean = True) As Boolean
         Dim owner As COSTemplateForm = CType(Me.Owner, COSTemplateForm)
         Dim errorList As ClientList(Of ErrorMessageController.Interface.BusinessEntities.cErrorMessage) = New ClientList(Of ErrorMessageController.Interface.BusinessEntities.cErrorMessage)
         Dim isValid As Boolean = True
@@ -67,15 +67,16 @@ Public Class TemplateNamePopup
             lblBaseStatus.Text = ""
             owner._presenter.DisplayErrors(Nothing)
         End If
-        If Not isValid Then
-            ' Returning focus here triggers LostFocus again when the user leaves the box.
+        If Not isValid AndAlso refocus Then
+            ' Not from LostFocus, where setting focus would take it back from the control the
+            ' user moved to, such as Cancel.
             txtTemplateName.Focus()
         End If
         Return isValid
     End Function
 
     Private Sub txtTemplateName_LostFocus(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtTemplateName.LostFocus
-        ValidateInput()
+        ValidateInput(False)
     End Sub
 
     Private Sub TemplateNamePopup_Shown(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Shown

@@ -82,7 +82,13 @@ Public Class ColumnTests
                    screen.cboResource.SelectedIndex = 1
                    Ui.Answer(Of ColumnChangePopup)(
                        Sub(p)
-                           p.rdoChangeOnAllDatesFrom.PerformClick()
+                           Dim culture = Threading.Thread.CurrentThread.CurrentCulture
+                           Threading.Thread.CurrentThread.CurrentCulture = Globalization.CultureInfo.GetCultureInfo("de-DE")
+                           Try
+                               p.rdoChangeOnAllDatesFrom.PerformClick()
+                           Finally
+                               Threading.Thread.CurrentThread.CurrentCulture = culture
+                           End Try
                            Assert.Equal("Change on All Dates From is required.", Status(p))
                            Dim drawn = DrawnDays(p.DateEditFrom)
                            Assert.Equal({"Black", "Red"}, {drawn(D), drawn(D.AddDays(1))})

@@ -87,6 +87,7 @@ Public Class SaveTests
                    Assert.Equal({DayA}, screen._presenter.Data.cMasterScheduleList.Select(Function(m) m.MasterScheduleDtDate.Value))
                    Assert.Equal({DayA}, StoredDays(Seed.HomeClinic))
                    Assert.Equal({DayB}, StoredDays(Seed.SecondClinic))
+                   Assert.Equal(2, screen.SchedulerStorage1.Appointments.CustomFieldMappings.Count)
                End Sub)
     End Sub
 
@@ -175,6 +176,17 @@ Public Class SaveTests
                    Assert.True(screen.rdbOpen.Checked)
                    Assert.Equal("", screen.txtClosedReason.Text)
                    Assert.NotNull(Day(screen, DayC))
+
+                   ' A service call that fails keeps the changes for the next save.
+                   screen._presenter.SystemAdminSchedulerProxyService = Nothing
+                   screen.rdbClosed.PerformClick()
+                   screen.txtClosedReason.Text = "Flood"
+                   Assert.Throws(Of NullReferenceException)(Sub() ClickMenu("&File", "&Save"))
+                   Assert.True(screen._presenter.ManualChangeCheck())
+                   Assert.NotNull(Day(screen, DayC))
+                   screen._presenter.SystemAdminSchedulerProxyService = Proxy
+                   ClickMenu("&File", "&Save")
+                   Assert.Equal("Flood", Proxy.GetSchedulerMasterScheduleByClinicID(Seed.HomeClinic).MasterScheduleList.Single(Function(m) m.MasterScheduleDt = DayA).ClosedReason)
                End Sub)
     End Sub
 

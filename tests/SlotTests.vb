@@ -102,11 +102,16 @@ Public Class SlotTests
                            Assert.Equal("03:30 PM", f.timeEnd.Text)
                            f.timeEnd.Text = "04:00 PM"
                            Assert.Empty(Messages())
+                           f.timeStart.Text = "02:00 PM"
+                           Assert.Equal("03:00 PM", f.timeEnd.Text)
+                           f.timeStart.Text = "03:00 PM"
                            Part(Of TextEdit)(f, "txtSubject").Text = " "
                            Assert.Equal({"Subject is required."}, Messages())
                            ok.PerformClick()
                            Part(Of TextEdit)(f, "txtSubject").Text = "Late slot"
                            ColumnChoices(f).SetItemChecked(0, False)
+                           day.DateTime = D.AddDays(1)
+                           day.DateTime = D
                            ok.PerformClick()
                            Assert.Equal({"Choose a Resource for the Appointment."}, Messages())
                            ColumnChoices(f).SetItemChecked(1, True)

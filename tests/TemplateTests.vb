@@ -186,9 +186,13 @@ Public Class TemplateTests
                                                        p.btnOK.PerformClick()
                                                        Assert.Equal({"Template Name must be unique."}, Messages())
                                                    End Sub)
-                   Ui.Answer(Of TemplateNamePopup)(Sub(p) p.btnCancel.PerformClick())
+                   Ui.Answer(Of TemplateNamePopup)(Sub(p)
+                                                       p.btnCancel.Focus()
+                                                       p.btnCancel.PerformClick()
+                                                   End Sub)
                    screen.btnTemplateSaveas.PerformClick()
                    Assert.Equal(2, Templates(screen).Count)
+                   Assert.Empty(Messages())
                End Sub)
     End Sub
 

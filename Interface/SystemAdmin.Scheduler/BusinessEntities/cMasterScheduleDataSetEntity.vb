@@ -32,12 +32,28 @@ Namespace SystemAdmin.Scheduler.Interface.BusinessEntities
         ''' <summary>
         ''' Keeps only what a save sends: new and changed slots, resources and history rows, and the
         ''' days that are new or changed or whose columns are. Deleted lists are kept as they are.
+        ''' The kept rows go into new lists; RestoreUnchanged puts the old ones back.
         ''' </summary>
         Public Sub RemoveUnchanged()
-            cAppointmentList.RemoveAll(Function(a) Not cTrackedEntity.Edited(a))
-            cScheduleResourceList.RemoveAll(Function(r) Not cTrackedEntity.Edited(r))
-            cMasterScheduleUpdateHistoryList.RemoveAll(Function(h) Not cTrackedEntity.Edited(h))
-            cMasterScheduleList.RemoveAll(Function(ms) Not IsDayToSave(ms))
+            _beforeRemove = CType(MemberwiseClone(), cMasterScheduleDataSetEntity)
+            cAppointmentList = New ClientList(Of cAppointment)(cAppointmentList.Where(AddressOf cTrackedEntity.Edited))
+            cScheduleResourceList = New ClientList(Of cScheduleResource)(cScheduleResourceList.Where(AddressOf cTrackedEntity.Edited))
+            cMasterScheduleUpdateHistoryList = New ClientList(Of cMasterScheduleUpdateHistory)(cMasterScheduleUpdateHistoryList.Where(AddressOf cTrackedEntity.Edited))
+            cMasterScheduleList = New ClientList(Of cMasterSchedule)(cMasterScheduleList.Where(AddressOf IsDayToSave))
+        End Sub
+
+        Private _beforeRemove As cMasterScheduleDataSetEntity
+
+        ''' <summary>
+        ''' Gives back every row after a RemoveUnchanged whose save failed; otherwise does nothing.
+        ''' </summary>
+        Public Sub RestoreUnchanged()
+            If _beforeRemove Is Nothing Then Return
+            cAppointmentList = _beforeRemove.cAppointmentList
+            cScheduleResourceList = _beforeRemove.cScheduleResourceList
+            cMasterScheduleUpdateHistoryList = _beforeRemove.cMasterScheduleUpdateHistoryList
+            cMasterScheduleList = _beforeRemove.cMasterScheduleList
+            _beforeRemove = Nothing
         End Sub
 
         Private Shared Function IsDayToSave(ByVal ms As cMasterSchedule) As Boolean
