@@ -448,7 +448,14 @@ Partial Public Class COSTemplateForm
                 Select Case result2
                     Case System.Windows.Forms.DialogResult.Yes
                         'Save
-                        shouldChangeDates = _presenter.SaveFromView()
+                        Try
+                            shouldChangeDates = _presenter.SaveFromView()
+                        Catch ex As Exception
+                            ' A save that throws keeps the old clinic, as a refused one does.
+                            cboLAClinic.SelectedValue = _presenter.SelectedClinicId
+                            _changingDates = False
+                            Throw
+                        End Try
 
 
                     Case System.Windows.Forms.DialogResult.Cancel

@@ -101,6 +101,11 @@ Public Class SaveTests
                    Assert.Equal(("Do you want to save your changes before switching to another clinic?", "Save Confirmation"), (cancelled.Text, cancelled.Caption))
                    Assert.Equal(Seed.HomeClinic, screen.cboLAClinic.SelectedValue)
                    Assert.Equal(Seed.HomeClinic, screen._presenter.SelectedClinicId)
+                   screen._presenter.SystemAdminSchedulerProxyService = Nothing
+                   Ui.AnswerMessageBox(DialogResult.Yes)
+                   Assert.Throws(Of NullReferenceException)(Sub() screen.cboLAClinic.SelectedValue = Seed.SecondClinic)
+                   screen._presenter.SystemAdminSchedulerProxyService = Proxy
+                   Assert.Equal(Seed.HomeClinic, screen.cboLAClinic.SelectedValue)
                    screen.rdbClosed.PerformClick()
                    Assert.Equal("Multi-Day closure", Day(screen, DayA).ClosedReason)
 
