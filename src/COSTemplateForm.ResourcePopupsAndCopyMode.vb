@@ -14,7 +14,6 @@ Imports Appiontment_Library.WICAppointment
 Imports TALMEBEX.Infrastructure.Interface
 Imports TALMEBEX.Interface_Library.WICAppointmentProperties.Interface
 
-#Region "COSTemplateForm Part 10"
 Partial Public Class COSTemplateForm
     Inherits TALMEBEX.Infrastructure.Layout.BaseClass_Form
     Implements IMasterSchedule
@@ -377,4 +376,3 @@ Partial Public Class COSTemplateForm
 #End Region
 
 End Class
-#End Region
