@@ -90,7 +90,7 @@ Partial Public Class COSTemplateForm
     ''' template, has at least one column. A missing record or an empty template list hides it.
     ''' </summary>
     Private Sub SetSchedulerVisibility()
-        Dim visible As Object
+        Dim visible As Boolean
         visible = False
         If _masterScheduleMode Then
             If _currentMasterScheduleRecord Is Nothing Then
@@ -530,9 +530,8 @@ Partial Public Class COSTemplateForm
     ''' The new record is dated on the selected day with the time removed and added to
     ''' _bsMasterSchedule. It becomes the current record unless setCurrentRecToNewRec is False.
     ''' </summary>
-    Private Function CreateNewMasterScheduleRecord(Optional ByVal setCurrentRecToNewRec As Object = True) As cMasterSchedule
-        Dim newRec As New cMasterSchedule
-        newRec = _presenter.CreateNewMasterSchedule()
+    Private Function CreateNewMasterScheduleRecord(Optional ByVal setCurrentRecToNewRec As Boolean = True) As cMasterSchedule
+        Dim newRec As cMasterSchedule = _presenter.CreateNewMasterSchedule()
         newRec.MasterScheduleDt = GetSelectedDay.Date
         newRec.MasterScheduleDtDate = GetSelectedDay().Date
         _bsMasterSchedule.Add(newRec)
@@ -620,8 +619,7 @@ Partial Public Class COSTemplateForm
                 If Not ms Is Nothing Then
                     'is there appointment data on the date 
                     If AreRealApptsOnDay(day) Then
-                        Dim errmessage As New cErrorMessage
-                        errmessage = _presenter.ErrService.GetErrorMessage(5021)
+                        Dim errmessage As cErrorMessage = _presenter.ErrService.GetErrorMessage(5021)
                         errmessage.PublicErrorDc = String.Format(errmessage.PublicErrorDc, day.ToShortDateString())
                         errorlist.Add(errmessage)
                         hasAppts = True
