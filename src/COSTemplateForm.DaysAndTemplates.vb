@@ -336,7 +336,6 @@ Partial Public Class COSTemplateForm
 
         grpTemplate.Enabled = enabled
         grpMasterSchedule.Enabled = enabled
-        grpMasterSchedule.Enabled = enabled
         DateNavigator1.Enabled = enabled
 
         ResourcesPopupCheckedListBoxControl1.Enabled = enabled
