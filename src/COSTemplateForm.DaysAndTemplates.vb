@@ -147,7 +147,7 @@ Partial Public Class COSTemplateForm
         Return SchedulerControl.ActiveView.GetVisibleIntervals().Start
     End Function
 
-    Private Sub SchedulerForm_Resize(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Resize
+    Private Sub COSTemplateForm_Resize(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Resize
         If (MasterScheduleMode = True) Then
             ' In master mode the scheduler shares the width with the copy group and is never
             ' narrower than 585. In template mode it takes the full width less 30.
