@@ -212,10 +212,9 @@ Partial Public Class COSTemplateForm
         _colorsHashTable.Clear()
         ' Restarting at 5 on every bind gives each type the same color after a clinic change, as
         ' long as the code lists come back in the same order.
-        _nextColor = 5
+        _nextColor = _colorRestart
         For Each apptType In _presenter.DataApptTypeCd.cCodeList
-            Dim apptColor As New Color
-            apptColor = Nothing
+            Dim apptColor As Color = Nothing
             Select Case apptType.LongDc
                 Case "WIC Appointment"
                     apptColor = Color.PaleTurquoise
@@ -617,7 +616,7 @@ Partial Public Class COSTemplateForm
                 ' that one even when several are selected.
                 Dim item As New DXMenuItem("Delete", New EventHandler(AddressOf DeleteAppointmentWithCheck))
                 item.Tag = SchedulerControl.SelectedAppointments(0)
-                CType(e.Menu, DXSubMenuItem).Items.Add(item)
+                e.Menu.Items.Add(item)
             End If
 
         ElseIf id = DevExpress.XtraScheduler.SchedulerMenuItemId.GotoMenu Then
