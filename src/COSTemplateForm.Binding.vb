@@ -438,13 +438,13 @@ Partial Public Class COSTemplateForm
                 '*******************************************************************************
                 '* Prompt the user for whether they want to save their changes                 *
                 '*******************************************************************************
-                Dim result2 As DialogResult
+                Dim result As DialogResult
                 Dim errorMessage As cErrorMessage
                 errorMessage = _presenter.ErrService.GetErrorMessage(5014)
 
-                result2 = MessageBox.Show(errorMessage.PublicErrorDc, "Save Confirmation", MessageBoxButtons.YesNoCancel, errorMessage.MessageboxIcon)
+                result = MessageBox.Show(errorMessage.PublicErrorDc, "Save Confirmation", MessageBoxButtons.YesNoCancel, errorMessage.MessageboxIcon)
 
-                Select Case result2
+                Select Case result
                     Case System.Windows.Forms.DialogResult.Yes
                         'Save
                         Try
@@ -544,7 +544,7 @@ Partial Public Class COSTemplateForm
         _presenter.DisplayErrors(Nothing)
     End Sub
 
-    Private Sub MyDateNavigator_CustomDrawDayNumberCell(ByVal sender As Object, ByVal e As DevExpress.XtraEditors.Calendar.CustomDrawDayNumberCellEventArgs) Handles DateNavigator1.CustomDrawDayNumberCell
+    Private Sub DateNavigator1_CustomDrawDayNumberCell(ByVal sender As Object, ByVal e As DevExpress.XtraEditors.Calendar.CustomDrawDayNumberCellEventArgs) Handles DateNavigator1.CustomDrawDayNumberCell
         ' Setting Handled without drawing anything leaves the cells for past days blank.
         If e.Date < Now.Date Then
             'disable past dates
