@@ -291,7 +291,7 @@ Partial Public Class COSTemplateForm
         Else
             Dim addColEnable As Boolean = False
             Dim deleteColEnable As Boolean = True
-            Dim cboResourceVisible As Object = True
+            Dim cboResourceEnabled As Boolean = True
             grpColumn.Enabled = True
             'This determines whether add or remove columns buttons are enabled
             If _masterScheduleMode Then
@@ -302,11 +302,11 @@ Partial Public Class COSTemplateForm
                 If masterSchedRec Is Nothing OrElse rdbClosed.Checked OrElse rdbHoliday.Checked Then
                     addColEnable = False
                     deleteColEnable = False
-                    cboResourceVisible = False
+                    cboResourceEnabled = False
                 ElseIf masterSchedRec.cMasterScheduleColumnList.Count = 0 Then
                     addColEnable = True
                     deleteColEnable = False
-                    cboResourceVisible = True
+                    cboResourceEnabled = True
                 Else
                     ' The loop stops at the first column matching the current resource. With no
                     ' match, the last column visited leaves Add enabled and Remove disabled.
@@ -320,7 +320,7 @@ Partial Public Class COSTemplateForm
                             deleteColEnable = False
                         End If
                     Next
-                    cboResourceVisible = True
+                    cboResourceEnabled = True
                 End If
             Else
                 Dim templateSchedRec As cTemplateSchedule = Nothing
@@ -328,11 +328,11 @@ Partial Public Class COSTemplateForm
                 If templateSchedRec Is Nothing OrElse rdbClosed.Checked OrElse rdbHoliday.Checked Then
                     addColEnable = False
                     deleteColEnable = False
-                    cboResourceVisible = False
+                    cboResourceEnabled = False
                 ElseIf templateSchedRec.cTemplateScheduleColumnList.Count = 0 Then
                     addColEnable = True
                     deleteColEnable = False
-                    cboResourceVisible = True
+                    cboResourceEnabled = True
                 Else
                     For Each col As cTemplateScheduleColumn In templateSchedRec.cTemplateScheduleColumnList
                         If col.SR_ID = CType(_bsResource.Current, cScheduleResource).Resource_Id Then
@@ -348,11 +348,11 @@ Partial Public Class COSTemplateForm
             End If
             Me.btnAddColumn.Enabled = addColEnable
             Me.btnDeleteColumn.Enabled = deleteColEnable
-            Me.cboResource.Enabled = cboResourceVisible
+            Me.cboResource.Enabled = cboResourceEnabled
 
             ' When the combo stays enabled and has no selection, it falls back to the first item.
             ' The click handlers read cboResource.SelectedItem directly.
-            If Not cboResourceVisible And cboResource.Items.Count > 0 Then
+            If Not cboResourceEnabled And cboResource.Items.Count > 0 Then
 
                 cboResource.SelectedIndex = -1
             ElseIf (cboResource.SelectedIndex = -1 AndAlso cboResource.Items.Count > 0) Then
@@ -493,7 +493,7 @@ Partial Public Class COSTemplateForm
         Dim errColl As New ClientList(Of cErrorMessage)
         Dim err As cErrorMessage
         Dim proceed As Boolean = True
-        Dim takeKareOfInAppointmentBindingComplete As Boolean = False
+        Dim apptTypeMismatchReported As Boolean = False
 
         If _masterScheduleMode Then
             Dim appt As cAppointment = e.SourceAppointment.GetSourceObject(SchedulerStorage1)
@@ -508,7 +508,7 @@ Partial Public Class COSTemplateForm
         ' further down, whether the error display is cleared.
         If proceed Then
             'Check whether the column and the Appointment Type are the same.
-            takeKareOfInAppointmentBindingComplete = _presenter.CheckApptTypeAgainstColApptType(e.SourceAppointment, CInt(e.EditedAppointment.ResourceId))
+            apptTypeMismatchReported = _presenter.CheckApptTypeAgainstColApptType(e.SourceAppointment, CInt(e.EditedAppointment.ResourceId))
             If e.EditedAppointment.Start.TimeOfDay < TimeEditOpen.Time.TimeOfDay Then
                 err = _presenter.ErrService.GetErrorMessage(9007)
                 err.PublicErrorDc = String.Format(err.PublicErrorDc, "Appointment Start Time", "the Day's Open Time")
@@ -525,7 +525,7 @@ Partial Public Class COSTemplateForm
         End If
         If Not proceed Then
             _presenter.DisplayErrors(errColl)
-        ElseIf Not takeKareOfInAppointmentBindingComplete Then
+        ElseIf Not apptTypeMismatchReported Then
             _presenter.DisplayErrors(Nothing)
         End If
         e.Allow = proceed
