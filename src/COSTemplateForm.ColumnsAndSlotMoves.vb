@@ -218,7 +218,7 @@ Partial Public Class COSTemplateForm
                                 End If
                             Next
                             If Not foundTheColumn Then 'create the column because this day is now supposed to be open
-                                Dim newCol As cMasterScheduleColumn = DirectCast(_presenter.CreateNewMasterScheduleColumn, cMasterScheduleColumn)
+                                Dim newCol As cMasterScheduleColumn = _presenter.CreateNewMasterScheduleColumn
                                 newCol.DisplayText = cboResource.SelectedItem.DisplayText
                                 newCol.SR_ID = cboResource.SelectedItem.Resource_ID
                                 newCol.MS_Id = masterSchedRec.Id
@@ -248,8 +248,7 @@ Partial Public Class COSTemplateForm
             Dim templateSchedRec As cTemplateSchedule = Nothing
             templateSchedRec = DirectCast(_bsTemplate.Current, cTemplateSchedule)
             If templateSchedRec IsNot Nothing Then
-                Dim col As New cTemplateScheduleColumn
-                col = DirectCast(_presenter.CreateNewTemplateScheduleColumn, cTemplateScheduleColumn)
+                Dim col As cTemplateScheduleColumn = _presenter.CreateNewTemplateScheduleColumn
                 col.SR_ID = cboResource.SelectedItem.Resource_ID
                 col.TS_Id = templateSchedRec.Id
                 templateSchedRec.cTemplateScheduleColumnList.Add(col)
@@ -457,9 +456,7 @@ Partial Public Class COSTemplateForm
         Dim proceed As Boolean = True
         If _masterScheduleMode Then
             Dim errColl As New ClientList(Of cErrorMessage)
-            ' The copy event arguments are cast to AppointmentEventArgs to reach the appointment
-            ' being copied.
-            Dim copyAppt As cAppointment = DirectCast(DirectCast(e, AppointmentEventArgs).Appointment.GetSourceObject(SchedulerStorage1), cAppointment)
+            Dim copyAppt As cAppointment = DirectCast(e.Appointment.GetSourceObject(SchedulerStorage1), cAppointment)
             If copyAppt.IsARealAppointment Then
                 proceed = False
                 Dim err As cErrorMessage = _presenter.ErrService.GetErrorMessage(5019)
