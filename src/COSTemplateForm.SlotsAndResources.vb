@@ -78,13 +78,13 @@ Partial Public Class COSTemplateForm
     End Sub
 
     ''' <summary>
-    ''' Replaces the built-in edit form; e.Handled = True keeps it from also opening. isValid stays
-    ''' False when the dialog is not OK or the selected resource is "(Any)", so
-    ''' DisplayErrors(Nothing) runs in those cases too.
+    ''' Replaces the built-in edit form; e.Handled = True keeps it from also opening.
+    ''' apptTypeMismatchReported stays False when the dialog is not OK or the selected resource
+    ''' is "(Any)", so DisplayErrors(Nothing) runs in those cases too.
     ''' </summary>
     Private Sub OnEditAppointmentFormShowing(ByVal sender As Object, ByVal e As DevExpress.XtraScheduler.AppointmentFormEventArgs) Handles SchedulerControl.EditAppointmentFormShowing
         Dim appointment As Appointment = e.Appointment
-        Dim isValid As Boolean = False
+        Dim apptTypeMismatchReported As Boolean = False
         Dim form As OpenAppointmentSlot
         form = New OpenAppointmentSlot(sender, appointment, _presenter.DataWICApptTypeCdActiveOnly, Me)
         AddOwnedForm(form)
@@ -92,7 +92,7 @@ Partial Public Class COSTemplateForm
         SchedulerControl.Refresh()
 
         If e.DialogResult = DialogResult.OK AndAlso SchedulerControl.SelectedResource.Caption <> "(Any)" Then
-            isValid = _presenter.CheckApptTypeAgainstColApptType(appointment, SchedulerControl.SelectedResource.Id)
+            apptTypeMismatchReported = _presenter.CheckApptTypeAgainstColApptType(appointment, SchedulerControl.SelectedResource.Id)
         End If
 
         ' A form shown with ShowDialog is not disposed when it closes, so it is disposed here
@@ -101,7 +101,7 @@ Partial Public Class COSTemplateForm
 
         e.Handled = True
 
-        If isValid = False Then
+        If apptTypeMismatchReported = False Then
             _presenter.DisplayErrors(Nothing)
         End If
     End Sub
@@ -119,7 +119,7 @@ Partial Public Class COSTemplateForm
 
     End Sub
 
-    Private Sub SchedulerControl1_InitNewAppointment(ByVal sender As Object, ByVal e As DevExpress.XtraScheduler.AppointmentEventArgs) Handles SchedulerControl.InitNewAppointment
+    Private Sub SchedulerControl_InitNewAppointment(ByVal sender As Object, ByVal e As DevExpress.XtraScheduler.AppointmentEventArgs) Handles SchedulerControl.InitNewAppointment
         e.Appointment.LabelId = 0
     End Sub
 
@@ -161,17 +161,17 @@ Partial Public Class COSTemplateForm
     ''' appointment can be deleted. Delete raises AppointmentDeleting, which records the deletion.
     ''' </summary>
     Private Sub DeleteAppointmentWithCheck(ByVal sender As System.Object, ByVal e As System.EventArgs)
-        Dim _selectedAppointment As DevExpress.XtraScheduler.Appointment
+        Dim selectedAppointment As DevExpress.XtraScheduler.Appointment
         'get appointment
-        _selectedAppointment = CType(CType(sender, DevExpress.Utils.Menu.DXMenuItem).Tag, DevExpress.XtraScheduler.Appointment)
+        selectedAppointment = CType(CType(sender, DevExpress.Utils.Menu.DXMenuItem).Tag, DevExpress.XtraScheduler.Appointment)
 
         If _masterScheduleMode Then
             'check the guts of the appointment.
             'If its the default appointment nothing has actually been saved to the db in a cAppointment class,
             'and there need not be a need to delete *and save* as we do for actual appointments
             'in the cAppointmentDeletedList
-            If (CType(_selectedAppointment.GetSourceObject(SchedulerStorage1), cAppointment)).IsARealAppointment() = False Then
-                _selectedAppointment.Delete()
+            If (CType(selectedAppointment.GetSourceObject(SchedulerStorage1), cAppointment)).IsARealAppointment() = False Then
+                selectedAppointment.Delete()
             Else
                 'Create new ClientList
                 Dim errorlist As New ClientList(Of cErrorMessage)
@@ -181,7 +181,7 @@ Partial Public Class COSTemplateForm
             End If
         Else
             'Template
-            _selectedAppointment.Delete()
+            selectedAppointment.Delete()
         End If
     End Sub
 
@@ -286,19 +286,19 @@ Partial Public Class COSTemplateForm
                 If _masterScheduleMode Then
 
                     'nothing is more important than the master schedule
-                    Dim col As Object
+                    Dim masterSchedRec As Object
 
                     ' With no master schedule record, every resource is shown. Otherwise only
                     ' resources that have a column in that record are shown.
-                    col = GetMasterScheduleRecord()
+                    masterSchedRec = GetMasterScheduleRecord()
 
-                    If col Is Nothing Then
+                    If masterSchedRec Is Nothing Then
                         showInCalendar = True
                     Else
-                        ' col is declared As Object, so cMasterScheduleColumnList is resolved
-                        ' late, at run time.
-                        For Each cMasterScheduleColumn As cMasterScheduleColumn In col.cMasterScheduleColumnList
-                            If cMasterScheduleColumn.SR_ID = DirectCast(e.Object, DevExpress.XtraScheduler.Resource).Id Then
+                        ' masterSchedRec is declared As Object, so cMasterScheduleColumnList is
+                        ' resolved late, at run time.
+                        For Each msc As cMasterScheduleColumn In masterSchedRec.cMasterScheduleColumnList
+                            If msc.SR_ID = DirectCast(e.Object, DevExpress.XtraScheduler.Resource).Id Then
                                 showInCalendar = True
                                 Exit For
                             End If
