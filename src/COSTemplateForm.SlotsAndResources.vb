@@ -34,7 +34,7 @@ Partial Public Class COSTemplateForm
                 ' by GetAppointmentsForADayAndResource; keep all three lists in step. The Equals
                 ' test stops an appointment from conflicting with itself.
                 If Not a.StatusId = 5 And Not a.StatusId = 6 And Not a.StatusId = 4 And Not e.Appointment.Equals(a) Then
-                    activeConflicts.Add(DirectCast(a, Appointment))
+                    activeConflicts.Add(a)
                 End If
             Next
 
@@ -42,9 +42,9 @@ Partial Public Class COSTemplateForm
 
                 ' The clone carries the values being applied, so its AllowOverbooks decides
                 ' whether overbooking is allowed.
-                If CType(e.AppointmentClone, DevExpress.XtraScheduler.Appointment).CustomFields("AllowOverbooks") = True Then
+                If e.AppointmentClone.CustomFields("AllowOverbooks") = True Then
                     For Each a As Appointment In activeConflicts
-                        If CType(a, DevExpress.XtraScheduler.Appointment).CustomFields("AllowOverbooks") = False Then
+                        If a.CustomFields("AllowOverbooks") = False Then
                             allowOverbookConflicts.Add(a)
                         End If
                     Next
@@ -111,10 +111,10 @@ Partial Public Class COSTemplateForm
         ' Only appointments with LabelId 0 are coloured by type; InitNewAppointment gives every
         ' new appointment that label. The colour is looked up in _colorsHashTable by
         ' WICAppointmentTypeCd.
-        If e.ViewInfo.Appointment.LabelId = 0 AndAlso e.ViewInfo.Appointment IsNot Nothing AndAlso CType(e.ViewInfo.Appointment, DevExpress.XtraScheduler.Appointment).CustomFields.Item("WICAppointmentTypeCd") IsNot Nothing Then
+        If e.ViewInfo.Appointment.LabelId = 0 AndAlso e.ViewInfo.Appointment IsNot Nothing AndAlso e.ViewInfo.Appointment.CustomFields.Item("WICAppointmentTypeCd") IsNot Nothing Then
             Dim appearance As AppearanceObject
             appearance = e.ViewInfo.Appearance
-            appearance.BackColor = DirectCast(_colorsHashTable(CType(e.ViewInfo.Appointment, DevExpress.XtraScheduler.Appointment).CustomFields.Item("WICAppointmentTypeCd")), System.Drawing.Color)
+            appearance.BackColor = DirectCast(_colorsHashTable(e.ViewInfo.Appointment.CustomFields.Item("WICAppointmentTypeCd")), System.Drawing.Color)
         End If
 
     End Sub
