@@ -223,24 +223,24 @@ Partial Public Class COSTemplateForm
                     ' The container holds only the list box on the first open, so the buttons are
                     ' created once. Later opens only move them below the resized list.
                     If dockPanel.Controls.Count = 1 Then
-                        Dim sb As New SimpleButton
-                        sb.Name = "SimpleButtonSelectAll"
+                        Dim selectAllButton As New SimpleButton
+                        selectAllButton.Name = "SimpleButtonSelectAll"
                         ' The Tag carries the list box so the click handler can reach it without a
                         ' field.
-                        sb.Tag = dockPanel.Controls(0)
-                        AddHandler sb.Click, AddressOf sb_Click
-                        sb.Text = "Select All"
-                        sb.Size = New Size(60, 20)
-                        sb.Location = New Point(2, listBox.Height + 2)
-                        dockPanel.Controls.Add(sb)
-                        Dim sb2 As New SimpleButton
-                        sb2.Name = "SimpleButtonUnselectAll"
-                        sb2.Tag = dockPanel.Controls(0)
-                        AddHandler sb2.Click, AddressOf sb2_Click
-                        sb2.Text = "Unselect All"
-                        sb2.Size = New Size(70, 20)
-                        sb2.Location = New Point(67, listBox.Height + 2)
-                        dockPanel.Controls.Add(sb2)
+                        selectAllButton.Tag = dockPanel.Controls(0)
+                        AddHandler selectAllButton.Click, AddressOf selectAllButton_Click
+                        selectAllButton.Text = "Select All"
+                        selectAllButton.Size = New Size(60, 20)
+                        selectAllButton.Location = New Point(2, listBox.Height + 2)
+                        dockPanel.Controls.Add(selectAllButton)
+                        Dim unselectAllButton As New SimpleButton
+                        unselectAllButton.Name = "SimpleButtonUnselectAll"
+                        unselectAllButton.Tag = dockPanel.Controls(0)
+                        AddHandler unselectAllButton.Click, AddressOf unselectAllButton_Click
+                        unselectAllButton.Text = "Unselect All"
+                        unselectAllButton.Size = New Size(70, 20)
+                        unselectAllButton.Location = New Point(67, listBox.Height + 2)
+                        dockPanel.Controls.Add(unselectAllButton)
                     Else
                         dockPanel.Controls(1).Location = New Point(2, listBox.Height + 2)
                         dockPanel.Controls(2).Location = New Point(67, listBox.Height + 2)
@@ -251,14 +251,14 @@ Partial Public Class COSTemplateForm
         End If
     End Sub
 
-    Private Sub sb2_Click(sender As Object, e As EventArgs)
+    Private Sub unselectAllButton_Click(sender As Object, e As EventArgs)
         Dim checkList As ResourcesCheckedListBoxControl = TryCast((CType(sender, SimpleButton)).Tag, ResourcesCheckedListBoxControl)
         For i As Integer = 0 To checkList.Items.Count - 1
             checkList.Items(i).CheckState = CheckState.Unchecked
         Next
     End Sub
 
-    Private Sub sb_Click(sender As Object, e As EventArgs)
+    Private Sub selectAllButton_Click(sender As Object, e As EventArgs)
         Dim checkList As ResourcesCheckedListBoxControl = TryCast((CType(sender, SimpleButton)).Tag, ResourcesCheckedListBoxControl)
         For i As Integer = 0 To checkList.Items.Count - 1
             checkList.Items(i).CheckState = CheckState.Checked
@@ -323,13 +323,13 @@ Partial Public Class COSTemplateForm
 
     End Sub
 
-    Private Sub RadioButtonCopyToTheNext_Click(sender As Object, e As EventArgs) Handles rdoCopyToTheNext.Click
+    Private Sub rdoCopyToTheNext_Click(sender As Object, e As EventArgs) Handles rdoCopyToTheNext.Click
 
         SetCopyMode()
 
     End Sub
 
-    Private Sub RadioButtonCopyStarttoEnd_Click(sender As Object, e As EventArgs) Handles rdoCopyStarttoEnd.Click
+    Private Sub rdoCopyStarttoEnd_Click(sender As Object, e As EventArgs) Handles rdoCopyStarttoEnd.Click
 
         SetCopyMode()
 
@@ -337,21 +337,21 @@ Partial Public Class COSTemplateForm
 
     Private Sub SetCopyMode()
 
-        Dim booltheOther As Boolean = Me.rdoCopyToTheNext.Checked
+        Dim copyToTheNext As Boolean = Me.rdoCopyToTheNext.Checked
 
-        Me.txtTheNextXDays.Enabled = booltheOther
+        Me.txtTheNextXDays.Enabled = copyToTheNext
 
-        Me.lblCopyStarting.Enabled = Not booltheOther
+        Me.lblCopyStarting.Enabled = Not copyToTheNext
 
-        Me.lblCopyEnding.Enabled = Not booltheOther
+        Me.lblCopyEnding.Enabled = Not copyToTheNext
 
-        Me.lblCopyEnding.Enabled = Not booltheOther
+        Me.lblCopyEnding.Enabled = Not copyToTheNext
 
-        Me.DateEditCopyStart.Enabled = Not booltheOther
+        Me.DateEditCopyStart.Enabled = Not copyToTheNext
 
-        Me.DateEditCopyEnd.Enabled = Not booltheOther
+        Me.DateEditCopyEnd.Enabled = Not copyToTheNext
 
-        If booltheOther Then
+        If copyToTheNext Then
 
             ' Matching the text colour to the background hides the dates while the other mode is
             ' active.
