@@ -345,8 +345,6 @@ Partial Public Class COSTemplateForm
 
         Me.lblCopyEnding.Enabled = Not copyToTheNext
 
-        Me.lblCopyEnding.Enabled = Not copyToTheNext
-
         Me.DateEditCopyStart.Enabled = Not copyToTheNext
 
         Me.DateEditCopyEnd.Enabled = Not copyToTheNext
