@@ -35,8 +35,8 @@ Partial Public Class COSTemplateForm
 
         If (chkMondays.Checked Or chkTuesdays.Checked Or chkWednesdays.Checked _
             Or ChkThursdays.Checked Or chkFridays.Checked Or chkSaturdays.Checked Or chkSundays.Checked) = False Then
-            Dim httpErrorMessage As cErrorMessage = _presenter.ErrService.GetErrorMessage(5006)
-            errColl.Add(httpErrorMessage)
+            Dim errMsg As cErrorMessage = _presenter.ErrService.GetErrorMessage(5006)
+            errColl.Add(errMsg)
             ErrorsFound = True
         End If
 
@@ -46,18 +46,18 @@ Partial Public Class COSTemplateForm
             ' Only the end date is checked here. It must fall before the same calendar day one
             ' year after today's UTC date.
             If DateEditCopyEnd.DateTime.Date >= DateTime.UtcNow.Date.AddYears(1) Then
-                Dim httpErrorMessage As cErrorMessage = _presenter.ErrService.GetErrorMessage(5009)
-                errColl.Add(httpErrorMessage)
+                Dim errMsg As cErrorMessage = _presenter.ErrService.GetErrorMessage(5009)
+                errColl.Add(errMsg)
                 ErrorsFound = True
             End If
         Else
             If Integer.TryParse(txtTheNextXDays.Text, NumberOfWeeksToCopy) = False Then
-                Dim httpErrorMessage As cErrorMessage = _presenter.ErrService.GetErrorMessage(5001)
-                errColl.Add(httpErrorMessage)
+                Dim errMsg As cErrorMessage = _presenter.ErrService.GetErrorMessage(5001)
+                errColl.Add(errMsg)
                 ErrorsFound = True
             ElseIf NumberOfWeeksToCopy < 1 Or NumberOfWeeksToCopy > 52 Then
-                Dim httpErrorMessage As cErrorMessage = _presenter.ErrService.GetErrorMessage(5002)
-                errColl.Add(httpErrorMessage)
+                Dim errMsg As cErrorMessage = _presenter.ErrService.GetErrorMessage(5002)
+                errColl.Add(errMsg)
                 ErrorsFound = True
             End If
         End If
@@ -74,14 +74,14 @@ Partial Public Class COSTemplateForm
             Dim WeekToProcessStart As DateTime
             ' If the selected day has no schedule record, a new one with closed reason "Closed" is
             ' used as the template, so the copy carries that reason to the target days.
-            Dim CopyToMS As cMasterSchedule = GetMasterScheduleRecordForADay(GetSelectedDay())
-            If CopyToMS Is Nothing Then
-                CopyToMS = CreateNewMasterScheduleRecord(False)
-                CopyToMS.ClosedReason = "Closed"
+            Dim CopyFromMS As cMasterSchedule = GetMasterScheduleRecordForADay(GetSelectedDay())
+            If CopyFromMS Is Nothing Then
+                CopyFromMS = CreateNewMasterScheduleRecord(False)
+                CopyFromMS.ClosedReason = "Closed"
             End If
             ' NewDate first holds the source date, only to fetch its appointments. The loops below
             ' reuse it for each target date.
-            NewDate = CopyToMS.MasterScheduleDtDate.Value
+            NewDate = CopyFromMS.MasterScheduleDtDate.Value
             ' Appointments are read once from the source day, and the same collection is copied to
             ' every target date.
             Dim AptsToCopy As Collection = GetAppointmentsForADay(NewDate.Date)
@@ -107,104 +107,97 @@ Partial Public Class COSTemplateForm
                         NewDate = NextWeekday(WeekToProcessStart, DayOfWeek.Monday)
                         ' The source day is never a target, so the template is not overwritten by
                         ' its own copy.
-                        If NewDate <= DateEditCopyEnd.DateTime.Date And NewDate.Date <> CopyToMS.MasterScheduleDtDate.Value.Date Then
+                        If NewDate <= DateEditCopyEnd.DateTime.Date And NewDate.Date <> CopyFromMS.MasterScheduleDtDate.Value.Date Then
                             ' Days holding real bookings are left untouched and reported with
                             ' error 5021. This does not set ErrorsFound, so the remaining days are
                             ' still copied.
                             If AreRealApptsOnDay(NewDate) = False Then
-                                CopyMasterScheduleRecord(CopyToMS, NewDate)
+                                CopyMasterScheduleRecord(CopyFromMS, NewDate)
                                 CopyAppointments(AptsToCopy, NewDate)
                             Else
-                                Dim httpErrorMessage As New cErrorMessage
-                                httpErrorMessage = _presenter.ErrService.GetErrorMessage(5021)
+                                Dim errMsg As cErrorMessage = _presenter.ErrService.GetErrorMessage(5021)
                                 ' The error text is used as a format string, and the skipped date
                                 ' fills its first placeholder.
-                                httpErrorMessage.PublicErrorDc = String.Format(httpErrorMessage.PublicErrorDc, NewDate.ToShortDateString)
-                                errColl.Add(httpErrorMessage)
+                                errMsg.PublicErrorDc = String.Format(errMsg.PublicErrorDc, NewDate.ToShortDateString)
+                                errColl.Add(errMsg)
                             End If
                         End If
                     End If
                     If chkTuesdays.Checked = True Then
                         NewDate = NextWeekday(WeekToProcessStart, DayOfWeek.Tuesday)
-                        If NewDate <= DateEditCopyEnd.DateTime.Date And NewDate.Date <> CopyToMS.MasterScheduleDtDate.Value.Date Then
+                        If NewDate <= DateEditCopyEnd.DateTime.Date And NewDate.Date <> CopyFromMS.MasterScheduleDtDate.Value.Date Then
                             If AreRealApptsOnDay(NewDate) = False Then
-                                CopyMasterScheduleRecord(CopyToMS, NewDate)
+                                CopyMasterScheduleRecord(CopyFromMS, NewDate)
                                 CopyAppointments(AptsToCopy, NewDate)
                             Else
-                                Dim httpErrorMessage As New cErrorMessage
-                                httpErrorMessage = _presenter.ErrService.GetErrorMessage(5021)
-                                httpErrorMessage.PublicErrorDc = String.Format(httpErrorMessage.PublicErrorDc, NewDate.ToShortDateString)
-                                errColl.Add(httpErrorMessage)
+                                Dim errMsg As cErrorMessage = _presenter.ErrService.GetErrorMessage(5021)
+                                errMsg.PublicErrorDc = String.Format(errMsg.PublicErrorDc, NewDate.ToShortDateString)
+                                errColl.Add(errMsg)
                             End If
                         End If
                     End If
                     If chkWednesdays.Checked = True Then
                         NewDate = NextWeekday(WeekToProcessStart, DayOfWeek.Wednesday)
-                        If NewDate <= DateEditCopyEnd.DateTime.Date And NewDate.Date <> CopyToMS.MasterScheduleDtDate.Value.Date Then
+                        If NewDate <= DateEditCopyEnd.DateTime.Date And NewDate.Date <> CopyFromMS.MasterScheduleDtDate.Value.Date Then
                             If AreRealApptsOnDay(NewDate) = False Then
-                                CopyMasterScheduleRecord(CopyToMS, NewDate)
+                                CopyMasterScheduleRecord(CopyFromMS, NewDate)
                                 CopyAppointments(AptsToCopy, NewDate)
                             Else
-                                Dim httpErrorMessage As New cErrorMessage
-                                httpErrorMessage = _presenter.ErrService.GetErrorMessage(5021)
-                                httpErrorMessage.PublicErrorDc = String.Format(httpErrorMessage.PublicErrorDc, NewDate.ToShortDateString)
-                                errColl.Add(httpErrorMessage)
+                                Dim errMsg As cErrorMessage = _presenter.ErrService.GetErrorMessage(5021)
+                                errMsg.PublicErrorDc = String.Format(errMsg.PublicErrorDc, NewDate.ToShortDateString)
+                                errColl.Add(errMsg)
                             End If
                         End If
                     End If
                     If ChkThursdays.Checked = True Then
                         NewDate = NextWeekday(WeekToProcessStart, DayOfWeek.Thursday)
-                        If NewDate <= DateEditCopyEnd.DateTime.Date And NewDate.Date <> CopyToMS.MasterScheduleDtDate.Value.Date Then
+                        If NewDate <= DateEditCopyEnd.DateTime.Date And NewDate.Date <> CopyFromMS.MasterScheduleDtDate.Value.Date Then
                             If AreRealApptsOnDay(NewDate) = False Then
-                                CopyMasterScheduleRecord(CopyToMS, NewDate)
+                                CopyMasterScheduleRecord(CopyFromMS, NewDate)
                                 CopyAppointments(AptsToCopy, NewDate)
                             Else
-                                Dim httpErrorMessage As New cErrorMessage
-                                httpErrorMessage = _presenter.ErrService.GetErrorMessage(5021)
-                                httpErrorMessage.PublicErrorDc = String.Format(httpErrorMessage.PublicErrorDc, NewDate.ToShortDateString)
-                                errColl.Add(httpErrorMessage)
+                                Dim errMsg As cErrorMessage = _presenter.ErrService.GetErrorMessage(5021)
+                                errMsg.PublicErrorDc = String.Format(errMsg.PublicErrorDc, NewDate.ToShortDateString)
+                                errColl.Add(errMsg)
                             End If
                         End If
                     End If
                     If chkFridays.Checked = True Then
                         NewDate = NextWeekday(WeekToProcessStart, DayOfWeek.Friday)
-                        If NewDate <= DateEditCopyEnd.DateTime.Date And NewDate.Date <> CopyToMS.MasterScheduleDtDate.Value.Date Then
+                        If NewDate <= DateEditCopyEnd.DateTime.Date And NewDate.Date <> CopyFromMS.MasterScheduleDtDate.Value.Date Then
                             If AreRealApptsOnDay(NewDate) = False Then
-                                CopyMasterScheduleRecord(CopyToMS, NewDate)
+                                CopyMasterScheduleRecord(CopyFromMS, NewDate)
                                 CopyAppointments(AptsToCopy, NewDate)
                             Else
-                                Dim httpErrorMessage As New cErrorMessage
-                                httpErrorMessage = _presenter.ErrService.GetErrorMessage(5021)
-                                httpErrorMessage.PublicErrorDc = String.Format(httpErrorMessage.PublicErrorDc, NewDate.ToShortDateString)
-                                errColl.Add(httpErrorMessage)
+                                Dim errMsg As cErrorMessage = _presenter.ErrService.GetErrorMessage(5021)
+                                errMsg.PublicErrorDc = String.Format(errMsg.PublicErrorDc, NewDate.ToShortDateString)
+                                errColl.Add(errMsg)
                             End If
                         End If
                     End If
                     If chkSaturdays.Checked = True Then
                         NewDate = NextWeekday(WeekToProcessStart, DayOfWeek.Saturday)
-                        If NewDate <= DateEditCopyEnd.DateTime.Date And NewDate.Date <> CopyToMS.MasterScheduleDtDate.Value.Date Then
+                        If NewDate <= DateEditCopyEnd.DateTime.Date And NewDate.Date <> CopyFromMS.MasterScheduleDtDate.Value.Date Then
                             If AreRealApptsOnDay(NewDate) = False Then
-                                CopyMasterScheduleRecord(CopyToMS, NewDate)
+                                CopyMasterScheduleRecord(CopyFromMS, NewDate)
                                 CopyAppointments(AptsToCopy, NewDate)
                             Else
-                                Dim httpErrorMessage As New cErrorMessage
-                                httpErrorMessage = _presenter.ErrService.GetErrorMessage(5021)
-                                httpErrorMessage.PublicErrorDc = String.Format(httpErrorMessage.PublicErrorDc, NewDate.ToShortDateString)
-                                errColl.Add(httpErrorMessage)
+                                Dim errMsg As cErrorMessage = _presenter.ErrService.GetErrorMessage(5021)
+                                errMsg.PublicErrorDc = String.Format(errMsg.PublicErrorDc, NewDate.ToShortDateString)
+                                errColl.Add(errMsg)
                             End If
                         End If
                     End If
                     If chkSundays.Checked = True Then
                         NewDate = NextWeekday(WeekToProcessStart, DayOfWeek.Sunday)
-                        If NewDate <= DateEditCopyEnd.DateTime.Date And NewDate.Date <> CopyToMS.MasterScheduleDtDate.Value.Date Then
+                        If NewDate <= DateEditCopyEnd.DateTime.Date And NewDate.Date <> CopyFromMS.MasterScheduleDtDate.Value.Date Then
                             If AreRealApptsOnDay(NewDate) = False Then
-                                CopyMasterScheduleRecord(CopyToMS, NewDate)
+                                CopyMasterScheduleRecord(CopyFromMS, NewDate)
                                 CopyAppointments(AptsToCopy, NewDate)
                             Else
-                                Dim httpErrorMessage As New cErrorMessage
-                                httpErrorMessage = _presenter.ErrService.GetErrorMessage(5021)
-                                httpErrorMessage.PublicErrorDc = String.Format(httpErrorMessage.PublicErrorDc, NewDate.ToShortDateString)
-                                errColl.Add(httpErrorMessage)
+                                Dim errMsg As cErrorMessage = _presenter.ErrService.GetErrorMessage(5021)
+                                errMsg.PublicErrorDc = String.Format(errMsg.PublicErrorDc, NewDate.ToShortDateString)
+                                errColl.Add(errMsg)
                             End If
                         End If
                     End If
@@ -218,7 +211,7 @@ Partial Public Class COSTemplateForm
                 ' Weeks are counted from the source day, and each pass covers the seven days after
                 ' the anchor. Example: a Wednesday source with 2 weeks and Monday checked gives
                 ' the Mondays 5 and 12 days later.
-                WeekToProcessStart = CopyToMS.MasterScheduleDtDate.Value.Date
+                WeekToProcessStart = CopyFromMS.MasterScheduleDtDate.Value.Date
                 ' Redraw is held off for all weeks. Keep this paired with the EndUpdate after the
                 ' loop.
                 SchedulerControl.BeginUpdate()
@@ -227,113 +220,106 @@ Partial Public Class COSTemplateForm
                     _presenter.DisplayStatus("Processing week " & counter.ToString)
                     If chkMondays.Checked = True Then
                         NewDate = NextWeekday(WeekToProcessStart, DayOfWeek.Monday)
-                        If NewDate.Date <> CopyToMS.MasterScheduleDtDate.Value.Date Then
+                        If NewDate.Date <> CopyFromMS.MasterScheduleDtDate.Value.Date Then
                             ' Dates at or past this limit are skipped without adding an error.
                             If NewDate < CDate("6/6/2079 23:59:59") Then 'gets highest possible date for sqlserver smalldatetime
                                 If AreRealApptsOnDay(NewDate) = False Then
-                                    CopyMasterScheduleRecord(CopyToMS, NewDate)
+                                    CopyMasterScheduleRecord(CopyFromMS, NewDate)
                                     CopyAppointments(AptsToCopy, NewDate)
                                 Else
-                                    Dim httpErrorMessage As New cErrorMessage
-                                    httpErrorMessage = _presenter.ErrService.GetErrorMessage(5021)
-                                    httpErrorMessage.PublicErrorDc = String.Format(httpErrorMessage.PublicErrorDc, NewDate.ToShortDateString)
-                                    errColl.Add(httpErrorMessage)
+                                    Dim errMsg As cErrorMessage = _presenter.ErrService.GetErrorMessage(5021)
+                                    errMsg.PublicErrorDc = String.Format(errMsg.PublicErrorDc, NewDate.ToShortDateString)
+                                    errColl.Add(errMsg)
                                 End If
                             End If
                         End If
                     End If
                     If chkTuesdays.Checked = True Then
                         NewDate = NextWeekday(WeekToProcessStart, DayOfWeek.Tuesday)
-                        If NewDate.Date <> CopyToMS.MasterScheduleDtDate.Value.Date Then
+                        If NewDate.Date <> CopyFromMS.MasterScheduleDtDate.Value.Date Then
                             If NewDate < CDate("6/6/2079 23:59:59") Then 'gets highest possible date for sqlserver smalldatetime
                                 If AreRealApptsOnDay(NewDate) = False Then
-                                    CopyMasterScheduleRecord(CopyToMS, NewDate)
+                                    CopyMasterScheduleRecord(CopyFromMS, NewDate)
                                     CopyAppointments(AptsToCopy, NewDate)
                                 Else
-                                    Dim httpErrorMessage As New cErrorMessage
-                                    httpErrorMessage = _presenter.ErrService.GetErrorMessage(5021)
-                                    httpErrorMessage.PublicErrorDc = String.Format(httpErrorMessage.PublicErrorDc, NewDate.ToShortDateString)
-                                    errColl.Add(httpErrorMessage)
+                                    Dim errMsg As cErrorMessage = _presenter.ErrService.GetErrorMessage(5021)
+                                    errMsg.PublicErrorDc = String.Format(errMsg.PublicErrorDc, NewDate.ToShortDateString)
+                                    errColl.Add(errMsg)
                                 End If
                             End If
                         End If
                     End If
                     If chkWednesdays.Checked = True Then
                         NewDate = NextWeekday(WeekToProcessStart, DayOfWeek.Wednesday)
-                        If NewDate.Date <> CopyToMS.MasterScheduleDtDate.Value.Date Then
+                        If NewDate.Date <> CopyFromMS.MasterScheduleDtDate.Value.Date Then
                             If NewDate < CDate("6/6/2079 23:59:59") Then 'gets highest possible date for sqlserver smalldatetime
                                 If AreRealApptsOnDay(NewDate) = False Then
-                                    CopyMasterScheduleRecord(CopyToMS, NewDate)
+                                    CopyMasterScheduleRecord(CopyFromMS, NewDate)
                                     CopyAppointments(AptsToCopy, NewDate)
                                 Else
-                                    Dim httpErrorMessage As New cErrorMessage
-                                    httpErrorMessage = _presenter.ErrService.GetErrorMessage(5021)
-                                    httpErrorMessage.PublicErrorDc = String.Format(httpErrorMessage.PublicErrorDc, NewDate.ToShortDateString)
-                                    errColl.Add(httpErrorMessage)
+                                    Dim errMsg As cErrorMessage = _presenter.ErrService.GetErrorMessage(5021)
+                                    errMsg.PublicErrorDc = String.Format(errMsg.PublicErrorDc, NewDate.ToShortDateString)
+                                    errColl.Add(errMsg)
                                 End If
                             End If
                         End If
                     End If
                     If ChkThursdays.Checked = True Then
                         NewDate = NextWeekday(WeekToProcessStart, DayOfWeek.Thursday)
-                        If NewDate.Date <> CopyToMS.MasterScheduleDtDate.Value.Date Then
+                        If NewDate.Date <> CopyFromMS.MasterScheduleDtDate.Value.Date Then
                             If NewDate < CDate("6/6/2079 23:59:59") Then 'gets highest possible date for sqlserver smalldatetime
                                 If AreRealApptsOnDay(NewDate) = False Then
-                                    CopyMasterScheduleRecord(CopyToMS, NewDate)
+                                    CopyMasterScheduleRecord(CopyFromMS, NewDate)
                                     CopyAppointments(AptsToCopy, NewDate)
                                 Else
-                                    Dim httpErrorMessage As New cErrorMessage
-                                    httpErrorMessage = _presenter.ErrService.GetErrorMessage(5021)
-                                    httpErrorMessage.PublicErrorDc = String.Format(httpErrorMessage.PublicErrorDc, NewDate.ToShortDateString)
-                                    errColl.Add(httpErrorMessage)
+                                    Dim errMsg As cErrorMessage = _presenter.ErrService.GetErrorMessage(5021)
+                                    errMsg.PublicErrorDc = String.Format(errMsg.PublicErrorDc, NewDate.ToShortDateString)
+                                    errColl.Add(errMsg)
                                 End If
                             End If
                         End If
                     End If
                     If chkFridays.Checked = True Then
                         NewDate = NextWeekday(WeekToProcessStart, DayOfWeek.Friday)
-                        If NewDate.Date <> CopyToMS.MasterScheduleDtDate.Value.Date Then
+                        If NewDate.Date <> CopyFromMS.MasterScheduleDtDate.Value.Date Then
                             If NewDate < CDate("6/6/2079 23:59:59") Then 'gets highest possible date for sqlserver smalldatetime
                                 If AreRealApptsOnDay(NewDate) = False Then
-                                    CopyMasterScheduleRecord(CopyToMS, NewDate)
+                                    CopyMasterScheduleRecord(CopyFromMS, NewDate)
                                     CopyAppointments(AptsToCopy, NewDate)
                                 Else
-                                    Dim httpErrorMessage As New cErrorMessage
-                                    httpErrorMessage = _presenter.ErrService.GetErrorMessage(5021)
-                                    httpErrorMessage.PublicErrorDc = String.Format(httpErrorMessage.PublicErrorDc, NewDate.ToShortDateString)
-                                    errColl.Add(httpErrorMessage)
+                                    Dim errMsg As cErrorMessage = _presenter.ErrService.GetErrorMessage(5021)
+                                    errMsg.PublicErrorDc = String.Format(errMsg.PublicErrorDc, NewDate.ToShortDateString)
+                                    errColl.Add(errMsg)
                                 End If
                             End If
                         End If
                     End If
                     If chkSaturdays.Checked = True Then
                         NewDate = NextWeekday(WeekToProcessStart, DayOfWeek.Saturday)
-                        If NewDate.Date <> CopyToMS.MasterScheduleDtDate.Value.Date Then
+                        If NewDate.Date <> CopyFromMS.MasterScheduleDtDate.Value.Date Then
                             If NewDate < CDate("6/6/2079 23:59:59") Then 'gets highest possible date for sqlserver smalldatetime
                                 If AreRealApptsOnDay(NewDate) = False Then
-                                    CopyMasterScheduleRecord(CopyToMS, NewDate)
+                                    CopyMasterScheduleRecord(CopyFromMS, NewDate)
                                     CopyAppointments(AptsToCopy, NewDate)
                                 Else
-                                    Dim httpErrorMessage As New cErrorMessage
-                                    httpErrorMessage = _presenter.ErrService.GetErrorMessage(5021)
-                                    httpErrorMessage.PublicErrorDc = String.Format(httpErrorMessage.PublicErrorDc, NewDate.ToShortDateString)
-                                    errColl.Add(httpErrorMessage)
+                                    Dim errMsg As cErrorMessage = _presenter.ErrService.GetErrorMessage(5021)
+                                    errMsg.PublicErrorDc = String.Format(errMsg.PublicErrorDc, NewDate.ToShortDateString)
+                                    errColl.Add(errMsg)
                                 End If
                             End If
                         End If
                     End If
                     If chkSundays.Checked = True Then
                         NewDate = NextWeekday(WeekToProcessStart, DayOfWeek.Sunday)
-                        If NewDate.Date <> CopyToMS.MasterScheduleDtDate.Value.Date Then
+                        If NewDate.Date <> CopyFromMS.MasterScheduleDtDate.Value.Date Then
                             If NewDate < CDate("6/6/2079 23:59:59") Then 'gets highest possible date for sqlserver smalldatetime
                                 If AreRealApptsOnDay(NewDate) = False Then
-                                    CopyMasterScheduleRecord(CopyToMS, NewDate)
+                                    CopyMasterScheduleRecord(CopyFromMS, NewDate)
                                     CopyAppointments(AptsToCopy, NewDate)
                                 Else
-                                    Dim httpErrorMessage As New cErrorMessage
-                                    httpErrorMessage = _presenter.ErrService.GetErrorMessage(5021)
-                                    httpErrorMessage.PublicErrorDc = String.Format(httpErrorMessage.PublicErrorDc, NewDate.ToShortDateString)
-                                    errColl.Add(httpErrorMessage)
+                                    Dim errMsg As cErrorMessage = _presenter.ErrService.GetErrorMessage(5021)
+                                    errMsg.PublicErrorDc = String.Format(errMsg.PublicErrorDc, NewDate.ToShortDateString)
+                                    errColl.Add(errMsg)
                                 End If
                             End If
                         End If
@@ -509,11 +495,11 @@ Partial Public Class COSTemplateForm
         If txtTheNextXDays.Text.Trim <> String.Empty Then
             Dim NumberOfWeeksToCopy As Integer
             If Integer.TryParse(txtTheNextXDays.Text, NumberOfWeeksToCopy) = False Then
-                Dim httpErrorMessage As cErrorMessage = _presenter.ErrService.GetErrorMessage(5001)
-                errColl.Add(httpErrorMessage)
+                Dim errMsg As cErrorMessage = _presenter.ErrService.GetErrorMessage(5001)
+                errColl.Add(errMsg)
             ElseIf NumberOfWeeksToCopy < 1 Or NumberOfWeeksToCopy > 52 Then
-                Dim httpErrorMessage As cErrorMessage = _presenter.ErrService.GetErrorMessage(5002)
-                errColl.Add(httpErrorMessage)
+                Dim errMsg As cErrorMessage = _presenter.ErrService.GetErrorMessage(5002)
+                errColl.Add(errMsg)
             End If
         End If
         ' Called even when the list is empty.
