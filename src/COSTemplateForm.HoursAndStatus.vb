@@ -136,8 +136,7 @@ Partial Public Class COSTemplateForm
                     Dim apptCol As Collection = GetAppointmentsForADay(aDay)
                     For Each appt As cAppointment In apptCol
                         If appt.StartTimeDateTime.TimeOfDay < TimeEditOpen.Time.TimeOfDay.Subtract(New TimeSpan(1, 0, 0)) Then
-                            Dim err As New cErrorMessage
-                            err = _presenter.ErrService.GetErrorMessage(5003)
+                            Dim err As cErrorMessage = _presenter.ErrService.GetErrorMessage(5003)
                             err.PublicErrorDc = String.Format(err.PublicErrorDc, (TimeEditOpen.Time.ToShortTimeString), aDay.ToShortDateString)
                             errs.Add(err)
                             dayHasError = True
@@ -303,8 +302,7 @@ Partial Public Class COSTemplateForm
                         ' Same rule as the open time: days with an appointment ending more than an
                         ' hour after the new close time keep their old CloseTime.
                         If appt.EndTime.TimeOfDay > TimeEditClose.Time.TimeOfDay.Add(New TimeSpan(1, 0, 0)) Then
-                            Dim err As New cErrorMessage
-                            err = _presenter.ErrService.GetErrorMessage(5004)
+                            Dim err As cErrorMessage = _presenter.ErrService.GetErrorMessage(5004)
                             err.PublicErrorDc = String.Format(err.PublicErrorDc, (TimeEditClose.Time.ToShortTimeString), aDay.ToShortDateString)
                             errs.Add(err)
                             dayHasError = True
