@@ -28,22 +28,22 @@ Partial Public Class COSTemplateForm
             ' Every visible day gets the chosen state, so a multi-day selection is changed in one
             ' pass.
             For Each ti As TimeInterval In SchedulerControl.ActiveView.GetVisibleIntervals
-                Dim selectedDate As Date = ti.Start
-                masterSchedule = GetMasterScheduleRecordForADay(selectedDate)
+                Dim visibleDay As Date = ti.Start
+                masterSchedule = GetMasterScheduleRecordForADay(visibleDay)
                 ' A day with no stored record gets a new one dated to that day, so it can be
                 ' saved.
                 If masterSchedule Is Nothing Then
                     masterSchedule = CreateNewMasterScheduleRecord(True)
-                    masterSchedule.MasterScheduleDt = selectedDate.Date
-                    masterSchedule.MasterScheduleDtDate = selectedDate.Date
+                    masterSchedule.MasterScheduleDt = visibleDay.Date
+                    masterSchedule.MasterScheduleDtDate = visibleDay.Date
                 End If
                 If rdbOpen.Checked Then
                     masterSchedule.HolidayName = Nothing
                     txtHolidayName.Text = Nothing
                     masterSchedule.ClosedReason = Nothing
                     txtClosedReason.Text = Nothing
-                    masterSchedule.OpenTimeDateTime = selectedDate.Date.ToShortDateString & " " & TimeEditOpen.Time.ToShortTimeString
-                    masterSchedule.CloseTimeDateTime = selectedDate.Date.ToShortDateString & " " & TimeEditClose.Time.ToShortTimeString
+                    masterSchedule.OpenTimeDateTime = visibleDay.Date.ToShortDateString & " " & TimeEditOpen.Time.ToShortTimeString
+                    masterSchedule.CloseTimeDateTime = visibleDay.Date.ToShortDateString & " " & TimeEditClose.Time.ToShortTimeString
 
                 ElseIf rdbClosed.Checked Then
                     'don't set closed if appopintments for the day
@@ -53,7 +53,7 @@ Partial Public Class COSTemplateForm
                         masterSchedule.ClosedReason = "Multi-Day closure"
                         DeleteMasterScheduleColumnsForADay(masterSchedule)
                     Else
-                        OpenClosedHolidayErrorMessage(errors, selectedDate)
+                        OpenClosedHolidayErrorMessage(errors, visibleDay)
                         setOpen = True
                     End If
 
@@ -63,7 +63,7 @@ Partial Public Class COSTemplateForm
                         masterSchedule.ClosedReason = Nothing
                         DeleteMasterScheduleColumnsForADay(masterSchedule)
                     Else
-                        OpenClosedHolidayErrorMessage(errors, selectedDate)
+                        OpenClosedHolidayErrorMessage(errors, visibleDay)
                         setOpen = True
                     End If
                 End If
@@ -203,7 +203,7 @@ Partial Public Class COSTemplateForm
         _changingDates = changingDates
     End Sub
 
-    Private Sub keeperrormessagecodehandy()
+    Private Sub DisplayCopyEndDateError()
         Dim errors As New Infrastructure.Interface.BusinessEntities.ClientList(Of ErrorMessageController.Interface.BusinessEntities.cErrorMessage)
 
 
@@ -221,8 +221,8 @@ Partial Public Class COSTemplateForm
     ByVal br As Brush, _
     ByVal r As Rectangle, _
     ByVal roundRadius As Integer)
-        Using path As GraphicsPath = Me.CreateRoundedRectPath(r, roundRadius), updr As New Region(path)
-            gr.FillRegion(br, updr)
+        Using path As GraphicsPath = Me.CreateRoundedRectPath(r, roundRadius), pathRegion As New Region(path)
+            gr.FillRegion(br, pathRegion)
         End Using
     End Sub
 
