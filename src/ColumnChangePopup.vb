@@ -61,49 +61,49 @@ Public Class ColumnChangePopup
     ''' cancel the close. Only the date-range option is checked; other options always pass.
     ''' </summary>
     Private Function ValidateInput() As Boolean
-        ' The dialog must be shown with a COSTemplateForm as its owner. msg is typed Object, so
+        ' The dialog must be shown with a COSTemplateForm as its owner. presenter is typed Object, so
         ' ErrService is found at run time.
-        Dim msg As Object = CType(MyBase.Owner, COSTemplateForm)._presenter
-        Dim eacErrors As New ClientList(Of TALMEBEX.ErrorMessageController.Interface.BusinessEntities.cErrorMessage)()
+        Dim presenter As Object = CType(MyBase.Owner, COSTemplateForm)._presenter
+        Dim errors As New ClientList(Of TALMEBEX.ErrorMessageController.Interface.BusinessEntities.cErrorMessage)()
         Dim blnHasErr As Boolean = False
         If rdoChangeOnAllDatesFrom.Checked Then
             'Change On All Dates From
             If DateEditFrom.DateTime = DateTime.MinValue Then
                 ' Each check runs only if no earlier one failed, so only the first problem found
                 ' is reported.
-                Dim eError As TALMEBEX.ErrorMessageController.Interface.BusinessEntities.cErrorMessage = msg.ErrService.GetErrorMessage(9001)
+                Dim eError As TALMEBEX.ErrorMessageController.Interface.BusinessEntities.cErrorMessage = presenter.ErrService.GetErrorMessage(9001)
                 eError.PublicErrorDc = String.Format(eError.PublicErrorDc, "Change on All Dates From")
-                eacErrors.Add(eError)
+                errors.Add(eError)
                 blnHasErr = True
             End If
             'Change On All Dates To
             If Not blnHasErr And DateEditTo.DateTime = DateTime.MinValue Then
-                Dim eError As TALMEBEX.ErrorMessageController.Interface.BusinessEntities.cErrorMessage = msg.ErrService.GetErrorMessage(9001)
+                Dim eError As TALMEBEX.ErrorMessageController.Interface.BusinessEntities.cErrorMessage = presenter.ErrService.GetErrorMessage(9001)
                 eError.PublicErrorDc = String.Format(eError.PublicErrorDc, "Change on All Dates To")
-                eacErrors.Add(eError)
+                errors.Add(eError)
                 blnHasErr = True
             End If
             'Range longer than 365 days
             If Not blnHasErr And DateEditTo.DateTime > DateEditFrom.DateTime.AddDays(365) Then
                 ' The range may be at most 365 days long. A To date exactly 365 days after From
                 ' passes; 366 days fails.
-                Dim eError As TALMEBEX.ErrorMessageController.Interface.BusinessEntities.cErrorMessage = msg.ErrService.GetErrorMessage(9090)
+                Dim eError As TALMEBEX.ErrorMessageController.Interface.BusinessEntities.cErrorMessage = presenter.ErrService.GetErrorMessage(9090)
                 eError.PublicErrorDc = String.Format(eError.PublicErrorDc, "Change on All Dates To", "365", "Changed on All Dates From")
-                eacErrors.Add(eError)
+                errors.Add(eError)
                 blnHasErr = True
             End If
             'Change date
             If Not blnHasErr And DateEditFrom.DateTime > DateEditTo.DateTime Then
-                Dim eError As TALMEBEX.ErrorMessageController.Interface.BusinessEntities.cErrorMessage = msg.ErrService.GetErrorMessage(9021)
+                Dim eError As TALMEBEX.ErrorMessageController.Interface.BusinessEntities.cErrorMessage = presenter.ErrService.GetErrorMessage(9021)
                 eError.PublicErrorDc = String.Format(eError.PublicErrorDc, "Change on All Dates To", "Changed on All Dates From")
-                eacErrors.Add(eError)
+                errors.Add(eError)
                 blnHasErr = True
             End If
 
             If blnHasErr Then
                 ' Since checks stop at the first error, the list holds one message, and the label
                 ' shows that one.
-                For Each item In eacErrors
+                For Each item In errors
                     lblBaseStatus.Text = ""
                     lblBaseStatus.Text = item.PublicErrorDc & " "
                 Next
