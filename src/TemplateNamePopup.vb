@@ -54,7 +54,6 @@ Public Class TemplateNamePopup
             owner._presenter.DisplayErrors(errorList)
             lblBaseStatus.Text = ""
             lblBaseStatus.Text = (errMsg.PublicErrorCd.ToString + " " + errMsg.PublicErrorDc)
-            Me.lblBaseStatus.Text = (errMsg.PublicErrorCd.ToString + " " + errMsg.PublicErrorDc)
             isValid = False
         ElseIf owner._presenter.DoesTemplateNameExist(txtTemplateName.Text) Then
             errMsg = owner._presenter.ErrService.GetErrorMessage(9006)
