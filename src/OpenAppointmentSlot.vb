@@ -98,7 +98,7 @@ Public Class OpenAppointmentSlot
 #End Region
 
     'When OK Button is clicked, changes of AppointmentStoreage will be saved and new row wil be added to the Appointment table.
-    Private Sub btnOK_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles SimpleButtonOK.Click
+    Private Sub SimpleButtonOK_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles SimpleButtonOK.Click
         ' The checks run in this order and stop at the first failure, so only that failure's error
         ' is shown. Setting Abort replaces the button's OK result, and FormClosing then cancels
         ' the close so the dialog stays open.
@@ -423,7 +423,7 @@ Public Class OpenAppointmentSlot
     Private Sub UpdateAppointmentStatus()
     End Sub
 
-    Private Sub edApptType_EditValueChanged(ByVal sender As Object, ByVal e As EventArgs) Handles AppointmentLabelEditApptType.EditValueChanged
+    Private Sub AppointmentLabelEditApptType_EditValueChanged(ByVal sender As Object, ByVal e As EventArgs) Handles AppointmentLabelEditApptType.EditValueChanged
         Select Case AppointmentLabelEditApptType.Label.MenuCaption
             Case "WIC Appointment"
                 ' WIC appointments always allow overbooks, so the checkbox is locked on.
@@ -514,7 +514,7 @@ Public Class OpenAppointmentSlot
         e.Cancel = err
     End Sub
 
-    Private Sub btnDelete_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles SimpleButtonDelete.Click
+    Private Sub SimpleButtonDelete_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles SimpleButtonDelete.Click
         ' In master schedule mode real appointments cannot be deleted. When no source object is
         ' found, nothing is deleted and the dialog closes.
         If _parent._masterScheduleMode Then
