@@ -226,17 +226,17 @@ Public Class OpenAppointmentSlot
             controller.ResourceIds.Clear()
             controller.ResourceIds.AddRange(AppointmentResourcesEdit1.ResourceIds)
 
-            Dim apptTypeCheckWasValid As Boolean = False
-            ' A single EmptyResource entry means no resource is selected. One resource passing the
+            Dim apptTypeMismatchReported As Boolean = False
+            ' A single EmptyResource entry means no resource is selected. One resource failing the
             ' type check is enough.
             If Not (controller.ResourceIds.Count = 1 And controller.ResourceIds(0).GetType.Name = "EmptyResource") Then
                 For Each ResourceId As Integer In controller.ResourceIds
                     If _parentPresenter.CheckApptTypeAgainstColApptType(apt, ResourceId) Then
-                        apptTypeCheckWasValid = True
+                        apptTypeMismatchReported = True
                     End If
                 Next
             End If
-            If Not apptTypeCheckWasValid Then
+            If Not apptTypeMismatchReported Then
                 _parentPresenter.DisplayErrors(Nothing)
             End If
         End If
@@ -328,11 +328,11 @@ Public Class OpenAppointmentSlot
                 _parentPresenter.DisplayErrors(Nothing)
                 result = True
             Else
-                Dim newCol As New ClientList(Of TALMEBEX.ErrorMessageController.Interface.BusinessEntities.cErrorMessage)
+                Dim ErrorCol As New ClientList(Of TALMEBEX.ErrorMessageController.Interface.BusinessEntities.cErrorMessage)
                 Dim cError As TALMEBEX.ErrorMessageController.Interface.BusinessEntities.cErrorMessage = _parentPresenter.ErrService.GetErrorMessage(5015)
                 cError.PublicErrorDc = String.Format(cError.PublicErrorDc, dtStart.DateTime.ToShortDateString)
-                newCol.Add(cError)
-                _parentPresenter.DisplayErrors(newCol)
+                ErrorCol.Add(cError)
+                _parentPresenter.DisplayErrors(ErrorCol)
                 result = False
             End If
         Else
