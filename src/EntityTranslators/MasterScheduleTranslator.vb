@@ -177,7 +177,7 @@ Namespace EntityTranslators
                 cMasterSchedule.MasterScheduleDtAsSaved = value.MasterScheduleDt
                 ' The Date part is taken from the service value before local conversion. At UTC-5,
                 ' 02:00 UTC on the 5th shows as 21:00 on the 4th, but this field holds the 5th.
-                cMasterSchedule.MasterScheduleDtDate = CType(value.MasterScheduleDt.Value.Date, Date?)
+                cMasterSchedule.MasterScheduleDtDate = value.MasterScheduleDt.Value.Date
             Else
                 cMasterSchedule.MasterScheduleDt = value.MasterScheduleDt
                 cMasterSchedule.MasterScheduleDtAsSaved = value.MasterScheduleDt
@@ -189,7 +189,7 @@ Namespace EntityTranslators
             If value.OpenTime IsNot Nothing Then
                 cMasterSchedule.OpenTime = value.OpenTime.Value.ToLocalTime
                 cMasterSchedule.OpenTimeAsSaved = value.OpenTime
-                cMasterSchedule.OpenTimeDate = CType(value.OpenTime.Value.Date, Date?)
+                cMasterSchedule.OpenTimeDate = value.OpenTime.Value.Date
             Else
                 cMasterSchedule.OpenTime = value.OpenTime
                 cMasterSchedule.OpenTimeAsSaved = value.OpenTime
@@ -199,7 +199,7 @@ Namespace EntityTranslators
             If value.CloseTime IsNot Nothing Then
                 cMasterSchedule.CloseTime = value.CloseTime.Value.ToLocalTime
                 cMasterSchedule.CloseTimeAsSaved = value.CloseTime
-                cMasterSchedule.CloseTimeDate = CType(value.CloseTime.Value.Date, Date?)
+                cMasterSchedule.CloseTimeDate = value.CloseTime.Value.Date
             Else
                 cMasterSchedule.CloseTime = value.CloseTime
                 cMasterSchedule.CloseTimeAsSaved = value.CloseTime
