@@ -61,8 +61,8 @@ Public Class ColumnChangePopup
     ''' cancel the close. Only the date-range option is checked; other options always pass.
     ''' </summary>
     Private Function ValidateInput() As Boolean
-        ' The dialog must be shown with a COSTemplateForm as its owner. presenter is typed Object, so
-        ' ErrService is found at run time.
+        ' The dialog must be shown with a COSTemplateForm as its owner. presenter is typed Object,
+        ' so ErrService is found at run time.
         Dim presenter As Object = CType(MyBase.Owner, COSTemplateForm)._presenter
         Dim errors As New ClientList(Of TALMEBEX.ErrorMessageController.Interface.BusinessEntities.cErrorMessage)()
         Dim blnHasErr As Boolean = False
