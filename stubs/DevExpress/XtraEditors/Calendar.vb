@@ -151,7 +151,7 @@ Namespace DevExpress.XtraEditors.Calendar
         End Sub
 
         ''' <summary>
-        ''' Draws each day cell as the handlers raise calls set its Style, or leaves it blank when they set Handled.
+        ''' Draws each day cell in the Style that the handlers called through raise set, or leaves it blank when they set Handled.
         ''' </summary>
         Public Sub PaintDays(g As Graphics, owner As Control, month As Date, isSelected As Func(Of Date, Boolean), raise As Action(Of CustomDrawDayNumberCellEventArgs))
             Dim cell As Size = CellSize(owner)
