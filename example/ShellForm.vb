@@ -1,6 +1,6 @@
 Imports Microsoft.Practices.CompositeUI
 Imports Microsoft.Practices.CompositeUI.EventBroker
-Imports Microsoft.Practices.CompositeUI.SmartParts
+Imports Microsoft.Practices.CompositeUI.WinForms
 Imports TALMEBEX.Infrastructure.Interface
 
 ''' <summary>The shell's main window: its menu, the MainWorkspace, a message area and a status line.</summary>
